@@ -411,6 +411,7 @@ Public Class Form1
             Label9.Text = kidou_exe_name
             If kidou_exe_name = "JTDX" Then
                 If transfer_to_external_log = "Yes" Then
+                    If myListener_open_falg = 0 Then  '  read_ini_ok_sub で開いていなければ
                     Dim port As Integer = 52001
                     Dim localEP As New System.Net.IPEndPoint(Val(IPAddress), port)
                     Timer2.Enabled = True
@@ -427,6 +428,7 @@ Public Class Form1
                     Dim listenThread As New System.Threading.Thread( _
                         New System.Threading.ThreadStart(AddressOf ServerThread))
                     listenThread.Start()
+                    End If
                 Else
                     Timer8.Interval = 2000
                     Timer8.Enabled = True
@@ -501,7 +503,10 @@ Public Class Form1
     End Sub
 
     Private Sub Exit_sub()
-
+        '  Application.Exit() raises FormClosing again, which calls Exit_sub once more
+        Static exit_flag As Integer = 0
+        If exit_flag = 1 Then Exit Sub
+        exit_flag = 1
         Form1_Top = Me.Top
         Form1_Left = Me.Left
         Form1_Height = Me.Height
@@ -648,6 +653,8 @@ Public Class Form1
                 strAry(6) = ary(6)  'sent_adi
                 strAry(7) = ary(7)   'rcvd_adi
                 TB.Rows.Add(DirectCast(strAry, Object()))
+                call_grid_ary_call.Add(UCase(ary(2)))
+                call_grid_ary_grid.Add(ary(3))
                 ffp = ffp + 1
             Loop
             objStreamReader.Close()
@@ -875,7 +882,7 @@ Public Class Form1
     '    log から Hamlog へ転送する項目を作る
     '----------------------------------------------------------------------------
     Private Sub AppendtoHDB_sub_from_adi_1()
-        If Trim(last_qso_data_csv) <> "" Then
+        If Trim(last_qso_data_adif) <> "" Then
             Dim n_read As Integer
             Dim n_write As Integer
             Dim i As Integer
@@ -884,7 +891,7 @@ Public Class Form1
                     PrintLine(fileNo40, "    この行には < が含まれていません。")
                 End If
             End If
-            adif_sub_str = last_qso_data_csv
+            adif_sub_str = last_qso_data_adif
             '--------------------------------------
             '  log 追記データ読み込み、項目単位に分離
             '-------------------------------------
@@ -2097,6 +2104,8 @@ Public Class Form1
         fp = ary6.GetUpperBound(0) - 1
         sub_mode_flag = 0
         submode_adi = ""
+        call_adi = "" : mode_adi = "" : gl_adi = "" : ymd_adi = "" : hhmm_adi = ""
+        band_adi = "" : freq_adi = "" : sent_adi = "" : rcvd_adi = ""
         For i As Integer = 1 To fp
             buf = ary6(i)
             Dim delimiter7 = ">"

@@ -109,7 +109,7 @@ Module IniFile
         PutIni("ADIF_ClubLog", "ClubLog_mode_fm", ClubLog_mode_fm, strPath & "FT8toThw.ini")
         PutIni("ADIF_ClubLog", "ClubLog_mode_rtty", ClubLog_mode_rtty, strPath & "FT8toThw.ini")
         PutIni("ADIF_ClubLog", "ClubLog_mode_psk", ClubLog_mode_psk, strPath & "FT8toThw.ini")
-        PutIni("ADIF_ClubLog", "ClubLog_mode_digi", mode_digi, strPath & "FT8toThw.ini")
+        PutIni("ADIF_ClubLog", "ClubLog_mode_digi", ClubLog_mode_digi, strPath & "FT8toThw.ini")
 
         PutIni("ADIF_ClubLog", "ClubLog_adif_out_ja_dx", ClubLog_adif_out_ja_dx, strPath & "FT8toThw.ini")
 

@@ -31,6 +31,8 @@ Module jtdx_wsjtx
         ' to upper bound minus 1. For "<call:3>ABC <eor>" the parts are "", "call:3>ABC ", "eor>",
         ' giving fp = 1. A line without "<" gives fp = -1 and the loop does not run.
         fp = tmplogin.GetUpperBound(0) - 1
+        call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
+        hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
             buf = tmplogin(i)
@@ -93,7 +95,7 @@ Module jtdx_wsjtx
 
         ' Eight fields in fixed order: date, time, call, grid, frequency, mode, sent and received
         ' report, each followed by a comma, so the line ends with one. Fields absent from this
-        ' record keep values from an earlier call, since none are cleared here.
+        ' record are empty, since they are cleared before the loop.
         bbuf = Trim(ymd_adi) + ","
         bbuf = bbuf + Trim(hhmm_adi) + ","
         bbuf = bbuf + Trim(call_adi) + ","
@@ -132,6 +134,8 @@ Module jtdx_wsjtx
         Dim buffer As String = tmp
         Dim tmplogin() As String = buffer.Split(adif_delim, System.StringSplitOptions.None)
         fp = tmplogin.GetUpperBound(0) - 1
+        call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
+        hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
             buf = tmplogin(i)
@@ -222,6 +226,8 @@ Module jtdx_wsjtx
         Dim buffer As String = tmp
         Dim tmplogin() As String = buffer.Split(adif_delim, System.StringSplitOptions.None)
         fp = tmplogin.GetUpperBound(0) - 1
+        call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
+        hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
             buf = tmplogin(i)

@@ -1,0 +1,88 @@
+Imports System.Reflection
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' A user's machine in a temporary folder: the program's folder (strPath) with FT8toThw.ini and
+''' the data files, LocalApplicationData with JTDX's and WSJT-X's ini and logs, and the folder of
+''' the stand-in windows.
+''' </summary>
+Module TestEnv
+    Public root As String
+    Public share As String
+
+    Public Function adif(ByVal callsign As String, ByVal ymd As String, ByVal hhmmss As String, ByVal freq As String, _
+                         Optional ByVal grid As String = "PM95", Optional ByVal station As String = "JA1ZZZ") As String
+        Dim f = Function(n As String, v As String) If(v = "", "", "<" & n & ":" & v.Length & ">" & v & " ")
+        Return f("call", callsign) & f("gridsquare", grid) & f("mode", "FT8") & f("rst_sent", "-10") & f("rst_rcvd", "-12") & _
+            f("qso_date", ymd) & f("time_on", hhmmss) & f("freq", freq) & f("station_callsign", station) & "<eor>"
+    End Function
+
+    Public Sub setup(ByVal jtdx_log() As String, ByVal wsjtx_log() As String, Optional ByVal ini_extra As String = "")
+        root = Path.Combine(Path.GetTempPath(), "ft8tothw_test_" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        share = Path.Combine(root, "share")
+        Directory.CreateDirectory(Path.Combine(share, "JTDX"))
+        Directory.CreateDirectory(Path.Combine(share, "WSJT-X"))
+        Directory.CreateDirectory(Path.Combine(root, "app"))
+        Process.Start("ln", "-s WSJT-X " & Path.Combine(share, "wsjt-x")).WaitForExit()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", share)
+        Environment.SetEnvironmentVariable("FT8TOTHW_WINDOWS", Path.Combine(root, "windows"))
+        File.WriteAllText(Path.Combine(share, "JTDX", "JTDX.ini"), "[Configuration]" & vbLf & "MyCall=JA1ZZZ" & vbLf & "EnableTCPConnection=false" & vbLf)
+        File.WriteAllText(Path.Combine(share, "WSJT-X", "WSJT-X.ini"), "[Configuration]" & vbLf & "MyCall=JA1ZZZ" & vbLf)
+        File.WriteAllLines(Path.Combine(share, "JTDX", "wsjtx_log.adi"), {"JTDX ADIF Export<eoh>"}.Concat(jtdx_log))
+        File.WriteAllLines(Path.Combine(share, "WSJT-X", "wsjtx_log.adi"), {"WSJT-X ADIF Export<eoh>"}.Concat(wsjtx_log))
+        Dim bin As String = Path.GetDirectoryName(GetType(TestEnv).Assembly.Location)
+        For Each f As String In {"cty.dat", "cty_dir.csv", "qrg_list.csv"}
+            File.Copy(Path.Combine(bin, f), Path.Combine(root, "app", f))
+        Next
+        strPath = Path.Combine(root, "app") & "\"
+        File.WriteAllText(strPath & "FT8toThw.ini", "[Config]" & vbLf & "ver=" & ver & vbLf & _
+            "hamlog_hdb_dir=" & root & "\Hamlog.hdb" & vbLf & _
+            "jtdx_log_adif=" & share & "\JTDX\wsjtx_log.adi" & vbLf & _
+            "wsjtx_log_adif=" & share & "\WSJT-X\wsjtx_log.adi" & vbLf & _
+            "transfer_to_external_log=No" & vbLf & ini_extra)
+    End Sub
+
+    ''' <summary>Starts Form1 as My.Application does: its default instance, shown.</summary>
+    Public Function start_form1() As Form1
+        Dim f As Form1 = Global.FT8toThw.My.MyProject.Forms.Form1
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Public Sub stop_form1(ByVal f As Form1)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>Calls a Private member, as the form's own events do.</summary>
+    Public Function call_private(ByVal obj As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return obj.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(obj, args)
+    End Function
+
+    ''' <summary>Runs action; every message box it shows is read and closed. Returns their texts.</summary>
+    Public Function messages_of(ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If frm.GetType().Name = "MessageBoxForm" Then
+                                       texts.Add(String.Join(vbLf, frm.Controls.Cast(Of Control).Select(Function(c) c.Text)) & vbLf & _
+                                                 CStr(frm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)))
+                                       frm.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        action()
+        t.Stop()
+        Return texts
+    End Function
+
+    Public Function grid_calls(ByVal f As Form1) As List(Of String)
+        Dim calls As New List(Of String)
+        For i As Integer = 0 To f.DataGridView1.Rows.Count - 2
+            calls.Add(CStr(f.DataGridView1(0, i).Value).Trim() & " " & CStr(f.DataGridView1(3, i).Value))
+        Next
+        Return calls
+    End Function
+End Module
