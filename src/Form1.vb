@@ -916,7 +916,7 @@ Public Class Form1
             Else
                 buf0 = Microsoft.VisualBasic.Left(ymd_adi, 4)
                 buf1 = Mid(ymd_adi, 5, 2)
-                buf2 = Microsoft.VisualBasic.Right(ymd_adi, 2)
+                buf2 = Mid(ymd_adi, 7, 2)  ' ADIF の値の後ろには空白がある
                 adi_date = buf0 & "/" & buf1 & "/" & buf2
             End If
             ymd_utc = adi_date

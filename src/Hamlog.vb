@@ -11,7 +11,8 @@ Module Hamlog
         <MarshalAs(UnmanagedType.LPStr)> Public lpData As String
     End Structure
 
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    ' LPStr, not a Declare's usual VBByRefStr, so that vbNullString reaches the API as NULL
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByRef lParam As COPYDATASTRUCT) As Integer
     Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Integer) As Integer
 

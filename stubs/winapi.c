@@ -303,6 +303,7 @@ int THWVB_SetBuffer(int th, const char *value, int field)
     snprintf(db[th].field[field], sizeof db[th].field[field], "%s", value ? value : "");
     for (p = db[th].field[field]; *p; p++)
         if (*p == '\t' || *p == '\r' || *p == '\n') *p = ' ';
+    trim(db[th].field[field]); /* a dbf field is space padded: its blanks are not kept */
     return 0;
 }
 

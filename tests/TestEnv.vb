@@ -50,6 +50,16 @@ Module TestEnv
         Return f
     End Function
 
+    ''' <summary>A stand-in top-level window (stubs/window.sh) until the process is killed.</summary>
+    Public Function open_window(ByVal cls As String, ByVal title As String) As Process
+        Dim bin As String = Path.GetDirectoryName(GetType(TestEnv).Assembly.Location)
+        Dim p As Process = Process.Start("sh", Path.Combine(bin, "..", "..", "..", "stubs", "window.sh") & " " & cls & " '" & title & "'")
+        Do Until Directory.Exists(Path.Combine(root, "windows")) AndAlso File.Exists(Path.Combine(root, "windows", p.Id.ToString))
+            Threading.Thread.Sleep(50)
+        Loop
+        Return p
+    End Function
+
     Public Sub stop_form1(ByVal f As Form1)
         f.Dispose()
     End Sub
