@@ -35,11 +35,11 @@ Module TestEnv
             File.Copy(Path.Combine(bin, f), Path.Combine(root, "app", f))
         Next
         strPath = Path.Combine(root, "app") & "\"
-        File.WriteAllText(strPath & "FT8toThw.ini", "[Config]" & vbLf & "ver=" & ver & vbLf & _
+        File.WriteAllText(strPath & "FT8toThw.ini", "[Config]" & vbLf & ini_extra & vbLf & "ver=" & ver & vbLf & _
             "hamlog_hdb_dir=" & root & "\Hamlog.hdb" & vbLf & _
             "jtdx_log_adif=" & share & "\JTDX\wsjtx_log.adi" & vbLf & _
             "wsjtx_log_adif=" & share & "\WSJT-X\wsjtx_log.adi" & vbLf & _
-            "transfer_to_external_log=No" & vbLf & ini_extra)
+            "transfer_to_external_log=No" & vbLf)
     End Sub
 
     ''' <summary>Starts Form1 as My.Application does: its default instance, shown.</summary>
