@@ -39,8 +39,8 @@ class Import(http.server.BaseHTTPRequestHandler):
         self.end_headers()
         self.wfile.write(answer.encode())
 
-    def do_PUT(self):
-        self.do_POST()
+    def log_message(self, format, *args):
+        pass
 
 
 os.makedirs(folder, exist_ok=True)

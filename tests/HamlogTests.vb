@@ -59,7 +59,7 @@ Public Class HamlogTests
         Try
             ja_dx_flag_zero = "Yes"
             log_type = "JTDX"
-            last_qso_data_adif = "<call:6>JA3AAA <tx_pwr:2>50 <comment:5>hello <qso_date:8>20261215 <time_on:4>2315 <eor>"
+            last_qso_data_adif = "<call:8>JA3AAA/1 <tx_pwr:2>50 <comment:5>hello <qso_date:8>20261215 <time_on:4>2315 <eor>"
             tx_pwr_adi = "50" : comment_adi = "hello"  ' as the JTDX parser leaves them
             call_private(f, "AppendtoHDB_sub_from_adi_1")
             Assert.Equal("0", dx_thw)

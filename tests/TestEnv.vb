@@ -34,12 +34,18 @@ Module TestEnv
         For Each f As String In {"cty.dat", "cty_dir.csv", "qrg_list.csv"}
             File.Copy(Path.Combine(bin, f), Path.Combine(root, "app", f))
         Next
+        For Each field As FieldInfo In GetType(Module1).GetFields()   ' the strings of a fresh start
+            If field.FieldType Is GetType(String) And field.Name <> "ver" Then field.SetValue(Nothing, "")
+        Next
         strPath = Path.Combine(root, "app") & "\"
-        File.WriteAllText(strPath & "FT8toThw.ini", "[Config]" & vbLf & ini_extra & vbLf & "ver=" & ver & vbLf & _
+        call_grid_ary_call.Clear()
+        call_grid_ary_grid.Clear()
+        If Not ini_extra.Contains("transfer_to_external_log") Then ini_extra = "transfer_to_external_log=No" & vbLf & ini_extra
+        File.WriteAllText(strPath & "FT8toThw.ini", "[Config]" & vbLf & "ver=" & ver & vbLf & _
             "hamlog_hdb_dir=" & root & "\Hamlog.hdb" & vbLf & _
             "jtdx_log_adif=" & share & "\JTDX\wsjtx_log.adi" & vbLf & _
             "wsjtx_log_adif=" & share & "\WSJT-X\wsjtx_log.adi" & vbLf & _
-            "transfer_to_external_log=No" & vbLf)
+            ini_extra & vbLf)
     End Sub
 
     ''' <summary>Starts Form1 as My.Application does: its default instance, shown.</summary>
@@ -69,22 +75,26 @@ Module TestEnv
         Return obj.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(obj, args)
     End Function
 
-    ''' <summary>Runs action; every message box it shows is read and closed. Returns their texts.</summary>
-    Public Function messages_of(ByVal action As Action) As List(Of String)
-        Dim texts As New List(Of String)
+    ''' <summary>Runs action; each dialog it opens (a Form3, a message box) is handed to on_dialog.</summary>
+    Public Sub with_dialogs(ByVal action As Action, ByVal on_dialog As Action(Of Form))
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If frm.GetType().Name = "MessageBoxForm" Then
-                                       texts.Add(String.Join(vbLf, frm.Controls.Cast(Of Control).Select(Function(c) c.Text)) & vbLf & _
-                                                 CStr(frm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)))
-                                       frm.Close()
-                                   End If
+                                   If frm.Modal And frm.Visible Then on_dialog(frm)
                                Next
                            End Sub
         t.Start()
         action()
         t.Stop()
+    End Sub
+
+    ''' <summary>Runs action; every message box it shows is read and closed. Returns their texts.</summary>
+    Public Function messages_of(ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        with_dialogs(action, Sub(frm)
+                                 texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)))
+                                 frm.Close()
+                             End Sub)
         Return texts
     End Function
 
