@@ -17,11 +17,18 @@ Public Class Form8
         Return CType(Me.Controls.Find("ComboBox" & (s + 1).ToString, True)(0), ComboBox)
     End Function
 
-    Private Sub Form8_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim flags()() As String = { _
+    '-----------------------------
+    '  FT8toThw.ini のモードの設定 (サービス毎に SSB, CW, FM, RTTY, PSK, DIGI)
+    '-----------------------------
+    Private Function mode_flags() As String()()
+        Return { _
             New String() {LoTW_mode_ssb, LoTW_mode_cw, LoTW_mode_fm, LoTW_mode_rtty, LoTW_mode_psk, LoTW_mode_digi}, _
             New String() {eQSL_mode_ssb, eQSL_mode_cw, eQSL_mode_fm, eQSL_mode_rtty, eQSL_mode_psk, eQSL_mode_digi}, _
             New String() {ClubLog_mode_ssb, ClubLog_mode_cw, ClubLog_mode_fm, ClubLog_mode_rtty, ClubLog_mode_psk, ClubLog_mode_digi}}
+    End Function
+
+    Private Sub Form8_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim flags()() As String = mode_flags()
         Dim ja_dx() As String = {LoTW_adif_out_ja_dx, eQSL_adif_out_ja_dx, ClubLog_adif_out_ja_dx}
         For s As Integer = 0 To 2
             For k As Integer = 0 To 5
@@ -107,10 +114,7 @@ Public Class Form8
     '-----------------------------
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         store_settings_sub()
-        Dim flags()() As String = { _
-            New String() {LoTW_mode_ssb, LoTW_mode_cw, LoTW_mode_fm, LoTW_mode_rtty, LoTW_mode_psk, LoTW_mode_digi}, _
-            New String() {eQSL_mode_ssb, eQSL_mode_cw, eQSL_mode_fm, eQSL_mode_rtty, eQSL_mode_psk, eQSL_mode_digi}, _
-            New String() {ClubLog_mode_ssb, ClubLog_mode_cw, ClubLog_mode_fm, ClubLog_mode_rtty, ClubLog_mode_psk, ClubLog_mode_digi}}
+        Dim flags()() As String = mode_flags()
         Dim ja_dx() As String = {LoTW_adif_out_ja_dx, eQSL_adif_out_ja_dx, ClubLog_adif_out_ja_dx}
         read_hdb_rec()
         Dim first_rec As Integer = CInt(Val(hdb_now_last_number)) + 1

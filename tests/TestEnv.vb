@@ -92,10 +92,15 @@ Module TestEnv
     Public Function messages_of(ByVal action As Action) As List(Of String)
         Dim texts As New List(Of String)
         with_dialogs(action, Sub(frm)
-                                 texts.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)))
+                                 texts.Add(message_text(frm))
                                  frm.Close()
                              End Sub)
         Return texts
+    End Function
+
+    ''' <summary>The text of a message box (Mono's MessageBoxForm).</summary>
+    Public Function message_text(ByVal frm As Form) As String
+        Return CStr(frm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm))
     End Function
 
     Public Function grid_calls(ByVal f As Form1) As List(Of String)
