@@ -9,4 +9,6 @@ if [ ! -f "$here/eqsl_cert.pem" ]; then
     -addext "subjectAltName=DNS:www.eqsl.cc" -keyout "$here/eqsl_key.pem" -out "$here/eqsl_cert.pem" 2>/dev/null
 fi
 grep -q " www.eqsl.cc" /etc/hosts || echo "127.0.0.1 www.eqsl.cc" >> /etc/hosts
+# a stand-in certificate of an earlier checkout has the same name in Mono's store: replace it
+rm -f ~/.config/.mono/new-certs/Trust/"$(openssl x509 -noout -subject_hash -in "$here/eqsl_cert.pem")".*
 cert-sync --quiet --user "$here/eqsl_cert.pem" >/dev/null

@@ -67,7 +67,9 @@ Module TestEnv
     End Function
 
     Public Sub stop_form1(ByVal f As Form1)
-        f.Dispose()
+        f.CheckBox1.Checked = False   ' closes error_FT8toThw.log, if the start opened it
+        f.Dispose()          ' its FormClosing runs Exit_sub, whose Application.Exit() posts a quit:
+        Application.DoEvents()   ' take it here, or the next message box would close at once
     End Sub
 
     ''' <summary>Calls a Private member, as the form's own events do.</summary>
