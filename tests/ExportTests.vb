@@ -31,8 +31,7 @@ Public Class ExportTests
     ' J14: Export writes each service's file from the new Hamlog records; a second Export finds none.
     <Fact>
     Public Sub Export_writes_the_new_records_per_service()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "[ADIF_LoTW]" & vbLf & "LoTW_mode_ssb=Yes" & vbLf & "LoTW_mode_cw=Yes" & vbLf & "LoTW_adif_out_ja_dx=DX" & vbLf & _
+        setup_two_logs("[ADIF_LoTW]" & vbLf & "LoTW_mode_ssb=Yes" & vbLf & "LoTW_mode_cw=Yes" & vbLf & "LoTW_adif_out_ja_dx=DX" & vbLf & _
               "[ADIF_eQSL]" & vbLf & "eQSL_mode_ssb=Yes" & vbLf & "eQSL_mode_cw=Yes" & vbLf & "eQSL_mode_digi=Yes" & vbLf & "[ADIF]" & vbLf & "hdb_now_last_number=1")
         File.WriteAllLines(root & "/Hamlog.hdb", {"OLD1", "JA3AAA" & vbTab & "26/12/16" & vbTab & "08:15J" & vbTab & "-10" & vbTab & "-12" & vbTab & "21" & vbTab & "FT8", _
                                                 "W1ABC" & vbTab & "26/12/16" & vbTab & "08:20U" & vbTab & "59" & vbTab & "57" & vbTab & "14" & vbTab & "LSB", _

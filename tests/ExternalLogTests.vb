@@ -4,8 +4,7 @@ Public Class ExternalLogTests
     ' J6: JTDX's external log on TCP 52001; Timer2_Tick adds the QSO to the grid and to both logs.
     <Fact>
     Public Sub Tcp_message_adds_the_newest_jtdx_qso_once()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "transfer_to_external_log=Yes")
+        setup_two_logs("transfer_to_external_log=Yes")
         File.WriteAllText(Path.Combine(share, "JTDX", "JTDX.ini"), "[Configuration]" & vbLf & "MyCall=JA1ZZZ" & vbLf & "EnableTCPConnection=true" & vbLf)
         Dim f As Form1 = start_form1()
         Dim new_qso As String = adif("JA3AAA", "20261215", "231500", "21.075300")

@@ -2,7 +2,7 @@ Public Class FormTests
     ' J1 + J12: no FT8toThw.ini opens 設定; OK stores the values, the next start runs with them; Cancel changes nothing.
     <Fact>
     Public Sub Settings_are_stored_by_ok_and_kept_by_cancel()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")})
+        setup_two_logs()
         File.Delete(strPath & "FT8toThw.ini")
         Dim f As Form1 = Nothing
         with_dialogs(Sub() f = start_form1(), Sub(frm)
@@ -59,7 +59,7 @@ Public Class FormTests
     ' J15: the error.log box writes error_FT8toThw.log with the ini, the password masked.
     <Fact>
     Public Sub Error_log_masks_the_password()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, "login_password=secret")
+        setup_two_logs("login_password=secret")
         Dim f As Form1 = start_form1()
         Try
             f.CheckBox1.Checked = True
@@ -75,7 +75,7 @@ Public Class FormTests
     ' J16: Exit saves the window position, and the next start puts the window there.
     <Fact>
     Public Sub Exit_saves_the_window_position()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")})
+        setup_two_logs()
         Dim f As Form1 = start_form1()
         f.Left = 77
         f.Width = 555

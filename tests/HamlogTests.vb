@@ -2,8 +2,7 @@ Public Class HamlogTests
     Private Shared ReadOnly new_qso As String = adif("JA3AAA", "20261215", "231500", "21.075300", "")
 
     Private Function start_with_wsjtx(ByVal ini_extra As String) As Form1
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "HamlogHdb_auto_append_flag=Yes" & vbLf & "send_freq_to_thw=Yes" & vbLf & "send_freq_type=Band" & vbLf & _
+        setup_two_logs("HamlogHdb_auto_append_flag=Yes" & vbLf & "send_freq_to_thw=Yes" & vbLf & "send_freq_type=Band" & vbLf & _
               "rmks1_koumoku_jun=LogType,TX_PWR,QSLMSG,Comment" & vbLf & "QSL_str=J" & vbLf & ini_extra)
         Return start_form1()
     End Function

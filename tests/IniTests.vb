@@ -17,7 +17,7 @@ Public Class IniTests
     ' J1: an ini of an older version is replaced: the two notices, then 設定.
     <Fact>
     Public Sub Older_ini_opens_the_settings()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")})
+        setup_two_logs()
         File.WriteAllText(strPath & "FT8toThw.ini", File.ReadAllText(strPath & "FT8toThw.ini").Replace("ver=" & ver, "ver=0.50"))
         Dim seen As New List(Of String)
         Dim f As Form1 = Nothing

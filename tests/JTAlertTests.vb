@@ -2,8 +2,7 @@ Public Class JTAlertTests
     ' J9: JTAlert's name and QTH go to Hamlog's Name and the chosen Rmks, only for the call they are of.
     <Fact>
     Public Sub Name_and_qth_come_from_jtalert_for_its_call_only()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "HamlogHdb_auto_append_flag=Yes" & vbLf & "send_to_thw_name_from_JTAlert=Yes" & vbLf & "qth_rmk_from_JTAlert=Rmk2" & vbLf & "pre_qth_from_JTAlert=Yes")
+        setup_two_logs("HamlogHdb_auto_append_flag=Yes" & vbLf & "send_to_thw_name_from_JTAlert=Yes" & vbLf & "qth_rmk_from_JTAlert=Rmk2" & vbLf & "pre_qth_from_JTAlert=Yes")
         Directory.CreateDirectory(Path.Combine(share, "HamApps", "JTAlert"))
         File.WriteAllText(Path.Combine(share, "HamApps", "JTAlert", "qso.xml"), "<QSO><CALL>JA3AAA</CALL><NAME>Taro</NAME><QTH>Osaka</QTH></QSO>")
         Dim f As Form1 = start_form1()

@@ -48,6 +48,11 @@ Module TestEnv
             ini_extra & vbLf)
     End Sub
 
+    ''' <summary>One QSO in JTDX's log, another in WSJT-X's.</summary>
+    Public Sub setup_two_logs(Optional ByVal ini_extra As String = "")
+        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, ini_extra)
+    End Sub
+
     ''' <summary>Starts Form1 as My.Application does: its default instance, shown.</summary>
     Public Function start_form1() As Form1
         Dim f As Form1 = Global.FT8toThw.My.MyProject.Forms.Form1

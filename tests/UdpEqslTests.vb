@@ -4,8 +4,7 @@ Public Class UdpEqslTests
     ' J7: a WSJT-X logged-ADIF datagram on UDP 2333 reaches Hamlog.hdb once; one without <call: is ignored.
     <Fact>
     Public Sub Udp_qso_reaches_the_hdb_once()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "wsjtx_use_udp_n1mm_to_log=Yes" & vbLf & "HamlogHdb_auto_append_flag=Yes" & vbLf & "time_utc_jst=all_utc")
+        setup_two_logs("wsjtx_use_udp_n1mm_to_log=Yes" & vbLf & "HamlogHdb_auto_append_flag=Yes" & vbLf & "time_utc_jst=all_utc")
         Dim wsjtx As Process = open_window("Qt5QWindowIcon", "WSJT-X   v2.6.1   by K1JT et al.")
         Dim f As Form1 = start_form1()
         Dim udp As New UdpClient()
@@ -29,8 +28,7 @@ Public Class UdpEqslTests
     ' J8: send_to_eQSL_sub uploads send_to_eQSL.adi (login header and the QSO) to eQSL.cc's import.
     <Fact>
     Public Sub Qso_is_uploaded_to_eqsl()
-        setup({adif("W1ABC", "20261201", "101500", "14.075900", "FN42")}, {adif("DL1AA", "20261203", "080000", "14.076100")}, _
-              "login_id=JA1ZZZ" & vbLf & "login_password=secret" & vbLf & "qth_nickname=Home")
+        setup_two_logs("login_id=JA1ZZZ" & vbLf & "login_password=secret" & vbLf & "qth_nickname=Home")
         Dim bin As String = Path.GetDirectoryName(GetType(TestEnv).Assembly.Location)
         Dim received As String = Path.Combine(root, "eqsl")
         Dim server As Process = Process.Start("python3", Path.Combine(bin, "..", "..", "..", "stubs", "eqsl_server.py") & " " & received)
