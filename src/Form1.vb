@@ -174,8 +174,6 @@ Public Class Form1
             fp2 = 0
             fp3 = 0
 
-            Timer8_sub_1st()
-
             If System.IO.File.Exists(LocalApplicationData_path & "\wsjt-x\wsjtx_log.adi") = True Then
                 fp1 = 1
                 log_type_wsjtx = "WSJT-X"
@@ -194,7 +192,9 @@ Public Class Form1
                 Dim Form3 As New Form3()
                 Form3.ShowDialog(Me)
                 Form3.Dispose()
+                System.Windows.Forms.Application.Exit()   '  log が無ければ終了
             Else
+                Timer8_sub_1st()   '  log を読むので log がある時だけ
                 kidou_1st_qso_jtdx_wsjtx_sub()
                 read_ini_ok_sub()
             End If
@@ -203,6 +203,10 @@ Public Class Form1
             Dim Form3 As New Form3()
             Form3.ShowDialog(Me)
             Form3.Dispose()
+            If System.IO.File.Exists(strPath & "FT8toThw.ini") = True Then   '  OK ならば新しい設定で起動し直す
+                System.Windows.Forms.Application.Restart()
+            End If
+            Form1_Activated_flag = 1   '  キャンセル : 設定が無いので監視はしない
         End If
 
 
@@ -372,7 +376,7 @@ Public Class Form1
         '-------------------------------
         If transfer_to_external_log = "Yes" Then
             Dim port As Integer = 52001
-            Dim localEP As New System.Net.IPEndPoint(Val(IPAddress), port)
+            Dim localEP As New System.Net.IPEndPoint(If(IPAddress = "", System.Net.IPAddress.Any, System.Net.IPAddress.Parse(IPAddress)), port)
             Timer2.Enabled = True
             Timer2.Interval = 2000
             myListener_open_falg = 1
@@ -413,7 +417,7 @@ Public Class Form1
                 If transfer_to_external_log = "Yes" Then
                     If myListener_open_falg = 0 Then  '  read_ini_ok_sub で開いていなければ
                     Dim port As Integer = 52001
-                    Dim localEP As New System.Net.IPEndPoint(Val(IPAddress), port)
+                    Dim localEP As New System.Net.IPEndPoint(If(IPAddress = "", System.Net.IPAddress.Any, System.Net.IPAddress.Parse(IPAddress)), port)
                     Timer2.Enabled = True
                     Timer2.Interval = 2000
                     myListener_open_falg = 1
@@ -877,6 +881,7 @@ Public Class Form1
         Dim Form3 As New Form3()
         Form3.ShowDialog(Me)
         Form3.Dispose()
+        System.Windows.Forms.Application.Restart()   '  新しい設定で起動し直す
     End Sub
     '----------------------------------------------------------------------------
     '    log から Hamlog へ転送する項目を作る
@@ -1731,6 +1736,7 @@ Public Class Form1
         Dim Form8 As New Form8()
         Form8.ShowDialog(Me)
         Form8.Dispose()
+        System.Windows.Forms.Application.Restart()   '  新しい Hamlog.hdb の番号で起動し直す
     End Sub
     Public Sub wsjtx_udp_n1mm_start_sub()
         wsjtx_n1mm_port = "2333"

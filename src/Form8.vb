@@ -95,7 +95,7 @@ Public Class Form8
         adif = adif & adif_field("qso_date", t.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture))
         adif = adif & adif_field("time_on", t.ToString("HHmm", Globalization.CultureInfo.InvariantCulture))
         adif = adif & adif_field("band", get_band(rec(6)))
-        adif = adif & adif_field("freq", rec(6))
+        adif = adif & adif_field("freq", If(is_qrg(rec(6)), "", rec(6)))
         adif = adif & adif_field("mode", rec(7))
         adif = adif & adif_field("rst_sent", rec(4))
         adif = adif & adif_field("rst_rcvd", rec(5))

@@ -143,12 +143,21 @@ Module cty_qrg
     End Sub
 
     ''' <summary>
-    ''' The band of qrg_list.csv that holds freq (MHz); "" when none.
+    ''' The band of qrg_list.csv whose qrg is freq (Hamlog's Freq in band form, as check_qrg_freq_sub
+    ''' gives it), else the band that holds freq (MHz); "" when none.
     ''' </summary>
     Function get_band(ByVal freq As String) As String
+        If is_qrg(freq) Then Return qrg_band(qrg_str.IndexOf(Trim(freq)))
         For i As Integer = 0 To qrg_band.Count - 1
             If qrg_low(i) <= Val(freq) And Val(freq) <= qrg_high(i) Then Return qrg_band(i)
         Next
         Return ""
+    End Function
+
+    ''' <summary>
+    ''' True when freq is a qrg of qrg_list.csv: a band, not a frequency.
+    ''' </summary>
+    Function is_qrg(ByVal freq As String) As Boolean
+        Return qrg_str.Contains(Trim(freq))
     End Function
 End Module

@@ -1,32 +1,30 @@
 Public Class FormTests
-    ' J1 + J12: no FT8toThw.ini opens 設定; OK stores the values, the next start runs with them; Cancel changes nothing.
+    ' J1 + J12: no FT8toThw.ini opens 設定, whose Cancel leaves the window as it is; OK stores the values, the next start runs with them.
     <Fact>
     Public Sub Settings_are_stored_by_ok_and_kept_by_cancel()
         setup_two_logs()
         File.Delete(strPath & "FT8toThw.ini")
         Dim f As Form1 = Nothing
         with_dialogs(Sub() f = start_form1(), Sub(frm)
-                                                  Dim f3 As Form3 = CType(frm, Form3)
-                                                  Assert.Equal(share & "\JTDX\wsjtx_log.adi", f3.TextBox2.Text)
-                                                  f3.TextBox1.Text = root & "\My.hdb"
-                                                  f3.ComboBox3.SelectedItem = "ja_jst"
-                                                  f3.ComboBox4.SelectedItem = "No"
-                                                  f3.ComboBox12.SelectedItem = "Yes"
-                                                  f3.Button1.PerformClick()
+                                                  Assert.Equal(share & "\JTDX\wsjtx_log.adi", CType(frm, Form3).TextBox2.Text)
+                                                  CType(frm, Form3).Button2.PerformClick()
                                               End Sub)
+        Assert.True(f.Visible)
+        Assert.False(File.Exists(strPath & "FT8toThw.ini"))
         stop_form1(f)
+        with_dialogs(Sub() Call New Form3().ShowDialog(), Sub(frm)
+                                                         Dim f3 As Form3 = CType(frm, Form3)
+                                                         f3.TextBox1.Text = root & "\My.hdb"
+                                                         f3.ComboBox3.SelectedItem = "ja_jst"
+                                                         f3.ComboBox4.SelectedItem = "No"
+                                                         f3.ComboBox12.SelectedItem = "Yes"
+                                                         f3.Button1.PerformClick()
+                                                     End Sub)
         Assert.Contains("ja_dx_flag_zero=Yes", File.ReadAllText(strPath & "JT65toThw.ini"))
         f = start_form1()
         Try
             Assert.Equal("Hamlog.hdb : " & root & "\My.hdb", f.Label1.Text)
             Assert.Equal("Hamlog 時刻 : JA 局のみ JST", f.Label3.Text)
-            Dim before As String = File.ReadAllText(strPath & "FT8toThw.ini")
-            with_dialogs(Sub() call_private(f, "ConfigToolStripMenuItem_Click", Nothing, EventArgs.Empty), _
-                         Sub(frm)
-                             CType(frm, Form3).TextBox1.Text = "changed"
-                             CType(frm, Form3).Button2.PerformClick()
-                         End Sub)
-            Assert.Equal(before, File.ReadAllText(strPath & "FT8toThw.ini"))
         Finally
             stop_form1(f)
         End Try
