@@ -1389,6 +1389,9 @@ Public Class Form1
         If transfer_to_external_log = "Yes" Then
             If msg_mae <> msg Then
                 msg_mae = msg
+                CheckFileUsing_sub()
+                read_last_qso_jtdx_wsjtx_adif_sub()
+                read_last_qso_jtdx_wsjtx_adif_sub_()
 
                 add_last_QSO_data_to_DataGridView1_sub_new_adif()
 
@@ -1937,8 +1940,10 @@ Public Class Form1
                             Label14.Text = jtdx_rec.ToString & " 件" '　起動中
                             Label14.Enabled = True
                             jtdx_last_adif_rec_mae = jtdx_rec
-                            Dim arrNums2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                            Dim numbers2 As Integer = arrNums2.Count()
+                            If System.IO.File.Exists(wsjtx_log_adif) = True Then
+                                Dim arrNums2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                                Dim numbers2 As Integer = arrNums2.Count()
+                            End If
                             adif_log_file_path = jtdx_log_adif
                         End If
                     End If
@@ -1950,30 +1955,34 @@ Public Class Form1
         '----------------------------------------------------------------------------
         If wsjtx_flag = 0 Then
             Label11.Text = "WSJT-X 起動していない"
-            Dim arrNums_wsjtx() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-            Dim numbers_wsjtx As Integer = arrNums_wsjtx.Count()
-            ft8_str_last = arrNums_wsjtx(numbers_wsjtx - 1)
-            ft8_str_last_wsjtx = arrNums_wsjtx(numbers_wsjtx - 1)
-            wsjtx_rec = numbers_wsjtx
-            Label12.Text = numbers_wsjtx.ToString & " 件"
-            Label12.Enabled = False
-            wsjtx_last_adif_rec_mae = wsjtx_rec
-            last_qso_data_adif = arrNums_wsjtx(numbers_wsjtx - 1)
-            adif_log_file_path = wsjtx_log_adif
+            If System.IO.File.Exists(wsjtx_log_adif) = True Then
+                Dim arrNums_wsjtx() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                Dim numbers_wsjtx As Integer = arrNums_wsjtx.Count()
+                ft8_str_last = arrNums_wsjtx(numbers_wsjtx - 1)
+                ft8_str_last_wsjtx = arrNums_wsjtx(numbers_wsjtx - 1)
+                wsjtx_rec = numbers_wsjtx
+                Label12.Text = numbers_wsjtx.ToString & " 件"
+                Label12.Enabled = False
+                wsjtx_last_adif_rec_mae = wsjtx_rec
+                last_qso_data_adif = arrNums_wsjtx(numbers_wsjtx - 1)
+                adif_log_file_path = wsjtx_log_adif
+            End If
             kidou_exe_name = ""
             Label9.Text = ""
         End If
         If jtdx_flag = 0 Then
             Label13.Text = "JTDX 起動していない"
-            Dim arrNums_jtdx() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-            Dim numbers_jtdx As Integer = arrNums_jtdx.Count()
-            ft8_str_last = arrNums_jtdx(numbers_jtdx - 1)
-            jtdx_rec = numbers_jtdx
-            jtdx_last_adif_rec_mae = jtdx_rec
-            last_qso_data_adif = arrNums_jtdx(numbers_jtdx - 1)
-            ft8_str_last_jtdx = arrNums_jtdx(numbers_jtdx - 1)
-            Label14.Text = jtdx_rec.ToString & " 件"
-            Label14.Enabled = False
+            If System.IO.File.Exists(jtdx_log_adif) = True Then
+                Dim arrNums_jtdx() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                Dim numbers_jtdx As Integer = arrNums_jtdx.Count()
+                ft8_str_last = arrNums_jtdx(numbers_jtdx - 1)
+                jtdx_rec = numbers_jtdx
+                jtdx_last_adif_rec_mae = jtdx_rec
+                last_qso_data_adif = arrNums_jtdx(numbers_jtdx - 1)
+                ft8_str_last_jtdx = arrNums_jtdx(numbers_jtdx - 1)
+                Label14.Text = jtdx_rec.ToString & " 件"
+                Label14.Enabled = False
+            End If
             kidou_exe_name = ""
             Label9.Text = ""
         End If
@@ -1994,7 +2003,7 @@ Public Class Form1
             If fp1 = 1 And fp2 = 0 Then  ' wsjtx_log_adif だけがあり jtdx_log_adif が無い
                 adif_log_file_path = wsjtx_log_adif
                 log_type = "WSJT-X"
-            ElseIf fp0 = 1 And fp2 = 1 Then
+            ElseIf fp1 = 0 And fp2 = 1 Then
                 adif_log_file_path = jtdx_log_adif
                 log_type = "JTDX"
             ElseIf fp1 = 1 And fp2 = 1 Then
@@ -2051,11 +2060,13 @@ Public Class Form1
                             Call add_adif_to_Hamlog_Timer8_sub()
                         End If
                         wsjtx_last_adif_rec_mae = wsjtx_rec
-                        Dim arrNums() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                        Dim numbers As Integer = arrNums.Count()
-                        jtdx_rec = numbers
-                        Label14.Text = jtdx_rec.ToString & " 件" '　起動中
-                        Label14.Enabled = False
+                        If System.IO.File.Exists(jtdx_log_adif) = True Then
+                            Dim arrNums() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                            Dim numbers As Integer = arrNums.Count()
+                            jtdx_rec = numbers
+                            Label14.Text = jtdx_rec.ToString & " 件" '　起動中
+                            Label14.Enabled = False
+                        End If
                     End If
                 End If
             End If
@@ -2083,15 +2094,18 @@ Public Class Form1
                                 ft8_str_last_jtdx = arrNums(numbers - 1)
                                 ft8_str_last = arrNums(numbers - 1)
                                 Call add_adif_to_Hamlog_Timer8_sub()
+                                jtdx_rec = numbers   '  JTDX の log の件数に戻す
                             End If
                             Label14.Text = jtdx_rec.ToString & " 件" '　起動中
                             Label14.Enabled = True
                             jtdx_last_adif_rec_mae = jtdx_rec
-                            Dim arrNums2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                            Dim numbers2 As Integer = arrNums2.Count()
-                            wsjtx_rec = numbers2
-                            Label12.Text = numbers2.ToString & " 件"
-                            Label12.Enabled = False
+                            If System.IO.File.Exists(wsjtx_log_adif) = True Then
+                                Dim arrNums2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                                Dim numbers2 As Integer = arrNums2.Count()
+                                wsjtx_rec = numbers2
+                                Label12.Text = numbers2.ToString & " 件"
+                                Label12.Enabled = False
+                            End If
                         End If
                     End If
                 End If

@@ -32,8 +32,8 @@ Module tcp_server
         Loop
     End Sub
 
-    ' Reads what JTDX sends; for each message the newest QSO of the JTDX log is read and msg is
-    ' set, which Timer2_Tick acts on.
+    ' Reads what JTDX sends; each message is set in msg, on which Timer2_Tick reads the newest QSO
+    ' of the JTDX log on the window's thread (the error log's file number belongs to that thread).
     Private Sub ClientThread(ByVal client As Object)
         Dim stm As System.Net.Sockets.NetworkStream = CType(client, ClientSocket).objStm
         Dim bytes(65535) As Byte
@@ -45,9 +45,6 @@ Module tcp_server
                 Exit Sub
             End Try
             If n = 0 Then Exit Sub
-            CheckFileUsing_sub()
-            read_last_qso_jtdx_wsjtx_adif_sub()
-            read_last_qso_jtdx_wsjtx_adif_sub_()
             msg = System.Text.Encoding.Default.GetString(bytes, 0, n)
         Loop
     End Sub

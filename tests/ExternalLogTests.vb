@@ -1,12 +1,14 @@
 Imports System.Net.Sockets
 
 Public Class ExternalLogTests
-    ' J6: JTDX's external log on TCP 52001; Timer2_Tick adds the QSO to the grid and to both logs.
+    ' J6: JTDX's external log on TCP 52001; Timer2_Tick adds the QSO to the grid and to both logs,
+    ' with error.log ticked (its file number is the window thread's).
     <Fact>
     Public Sub Tcp_message_adds_the_newest_jtdx_qso_once()
         setup_two_logs("transfer_to_external_log=Yes" & vbLf & "IPAddress=127.0.0.1")
         File.WriteAllText(Path.Combine(share, "JTDX", "JTDX.ini"), "[Configuration]" & vbLf & "MyCall=JA1ZZZ" & vbLf & "EnableTCPConnection=true" & vbLf)
         Dim f As Form1 = start_form1()
+        f.CheckBox1.Checked = True
         Dim new_qso As String = adif("JA3AAA", "20261215", "231500", "21.075300")
         File.AppendAllText(Path.Combine(share, "JTDX", "wsjtx_log.adi"), new_qso & vbLf)
         Dim client As New TcpClient("127.0.0.1", 52001)

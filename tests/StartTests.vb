@@ -18,4 +18,29 @@ Public Class StartTests
             stop_form1(f)
         End Try
     End Sub
+
+    ' J1 + J4: a start with one program's log only; a new QSO goes to Hamlog.hdb once and creates the other log.
+    <Fact>
+    Public Sub Start_with_one_log_takes_each_new_qso_once()
+        For Each prog As String In {"WSJT-X", "JTDX"}
+            Dim other As String = If(prog = "JTDX", "WSJT-X", "JTDX")
+            setup_two_logs("HamlogHdb_auto_append_flag=Yes")
+            File.Delete(Path.Combine(share, other, "wsjtx_log.adi"))
+            Dim f As Form1 = start_form1()
+            Dim window As Process = open_window("Qt5QWindowIcon", If(prog = "JTDX", "JTDX   by HF community   v2.2.159", "WSJT-X   v2.6.1   by K1JT et al."))
+            Try
+                Dim new_qso As String = adif("JA3AAA", "20261215", "231500", "21.075300")
+                call_private(f, "Timer8_sub")
+                File.AppendAllText(Path.Combine(share, prog, "wsjtx_log.adi"), new_qso & vbLf)
+                call_private(f, "Timer8_sub")
+                call_private(f, "Timer8_sub")
+                Assert.Single(File.ReadAllLines(root & "/Hamlog.hdb"))
+                Assert.Equal({new_qso}, File.ReadAllLines(Path.Combine(share, other, "wsjtx_log.adi")))
+                Assert.Equal("2 JA3AAA", grid_calls(f).Last())
+            Finally
+                window.Kill()
+                stop_form1(f)
+            End Try
+        Next
+    End Sub
 End Class
