@@ -48,6 +48,7 @@ Public Class Form1
 
     Dim Check_TThwin_Kidou_flag As Integer
     Dim sent_LogQSO_to_THW_flag As Integer = 0
+    Dim manual_transfer_flag As Integer = 0
     Dim LogQSO_add_flag As Integer = 0
 
     Dim Timer1_sub_flag As Integer = 0
@@ -196,6 +197,7 @@ Public Class Form1
             Else
                 Timer8_sub_1st()   '  log を読むので log がある時だけ
                 kidou_1st_qso_jtdx_wsjtx_sub()
+                Timer8_sub_1st()   '  重複削除で書き直した log の件数を取り直す
                 read_ini_ok_sub()
             End If
         Else
@@ -1227,8 +1229,10 @@ Public Class Form1
             DoneHamlogDLL()
             SetDbsShare(0)
         End If
-        If recno_mae = recno_ato Then
+        If recno_mae = recno_ato And manual_transfer_flag = 0 Then   '  転送し直しは一度だけ
+            manual_transfer_flag = 1
             Call Manual_transfer_to_hdb_sub()
+            manual_transfer_flag = 0
         End If
         bbuf0 = ""
         For i As Integer = 0 To 5

@@ -132,6 +132,7 @@ Module IniFile
         wsjtx_log_adif = GetIni("Config", "wsjtx_log_adif", "", strPath & "FT8toThw.ini")
         time_utc_jst = GetIni("Config", "time_utc_jst", "", strPath & "FT8toThw.ini")
         QSL_str = GetIni("Config", "QSL_str", "", strPath & "FT8toThw.ini")
+        set_mode = GetIni("Config", "set_mode", "", strPath & "FT8toThw.ini")
         log_type = GetIni("Config", "log_type", "", strPath & "FT8toThw.ini")
 
         rmks1_koumoku_jun = GetIni("Config", "rmks1_koumoku_jun", "", strPath & "FT8toThw.ini")

@@ -102,16 +102,13 @@ Module Module8
             ' Encoding.Default is the system ANSI code page, and the log is written back in that
             ' same encoding.
             Dim sr As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
-            ' For a callsign of length 5 this builds "<station_callsign:5>" followed by the
-            ' callsign. When the callsign is blank, the length keeps its previous value.
-            buf1 = "<station_callsign:" & my_callsign_jtdx_len.ToString & ">" & my_callsign_jtdx
             While sr.Peek() <> -1
 
                 tmp1 = sr.ReadLine()
-                ' Only lines carrying this station callsign tag and a call field are collected.
-                ' Every other line, including header lines and other stations' records, is absent
-                ' from the rewritten log.
-                If InStr(tmp1, buf1) > 0 Then
+                ' Records (lines with a call field, of any station) are keyed by their date and
+                ' time; every other line, such as the header, is kept with "#" before it, which
+                ' sorts ahead of the dates.
+                bbuf = "#" & tmp1
                     If InStr(tmp1, "<call:") > 0 Then
                         Dim strArray() As String = New String() {"<"}
                         buf4 = tmp1
@@ -146,10 +143,9 @@ Module Module8
                         ' therefore drops only lines that are identical character for character,
                         ' and the text after the first "#" gives the line back.
                         bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp1
-                        Form1.ListBox1.Items.Add(bbuf)
-                        Form1.ListBox4.Items.Add(bbuf)
                     End If
-                End If
+                Form1.ListBox1.Items.Add(bbuf)
+                Form1.ListBox4.Items.Add(bbuf)
             End While
             sr.Close()
             ' The array has Count+3 slots, so the spare slots stay Nothing. Distinct folds them
@@ -180,7 +176,7 @@ Module Module8
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
                     buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, StringSplitOptions.None)
+                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
                     PrintLine(fileNo6, str(1))
                 End If
             End While
@@ -193,12 +189,11 @@ Module Module8
         'wsjt-x
         If System.IO.File.Exists(LocalApplicationData_path & "\WSJT-X\wsjtx_log.adi") = True Then
             fileName1 = LocalApplicationData_path & "\WSJT-X\wsjtx_log.adi"
-            buf2 = "<station_callsign:" & my_callsign_wsjtx_len.ToString & ">" & my_callsign_wsjtx
             Dim sr As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
             While sr.Peek() <> -1
 
                 tmp2 = sr.ReadLine()
-                If InStr(tmp2, buf2) > 0 Then
+                bbuf = "#" & tmp2
                     If InStr(tmp2, "<call:") > 0 Then
                         Dim strArray() As String = New String() {"<"}
                         buf4 = tmp2
@@ -225,10 +220,9 @@ Module Module8
                             End If
                         Next
                         bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp2
-                        Form1.ListBox1.Items.Add(bbuf)
-                        Form1.ListBox4.Items.Add(bbuf)
                     End If
-                End If
+                Form1.ListBox1.Items.Add(bbuf)
+                Form1.ListBox4.Items.Add(bbuf)
 
 
             End While
@@ -261,7 +255,7 @@ Module Module8
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
                     buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, StringSplitOptions.None)
+                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
                     PrintLine(fileNo6, str(1))
                 End If
 
@@ -312,7 +306,7 @@ Module Module8
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
                     buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, StringSplitOptions.None)
+                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
                     ' Both logs receive identical lines in identical order.
                     PrintLine(fileNo5, str(1))
                     PrintLine(fileNo6, str(1))

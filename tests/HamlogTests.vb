@@ -27,6 +27,26 @@ Public Class HamlogTests
         End Try
     End Sub
 
+    ' J5 (THW not running), the append fails (its folder is missing): one more try, then no more.
+    <Fact>
+    Public Sub Failed_append_is_tried_once_more_only()
+        Dim f As Form1 = start_with_wsjtx("")
+        Dim wsjtx As Process = open_window("Qt5QWindowIcon", "WSJT-X   v2.6.1   by K1JT et al.")
+        Dim folder As String = Path.Combine(root, "later")
+        hamlog_hdb_dir = folder & "\Hamlog.hdb"
+        Try
+            call_private(f, "Timer8_sub")
+            File.AppendAllText(Path.Combine(share, "WSJT-X", "wsjtx_log.adi"), new_qso & vbLf)
+            Dim folder_made As Task = Task.Delay(5000).ContinueWith(Sub(t) Directory.CreateDirectory(folder))
+            call_private(f, "Timer8_sub")
+            folder_made.Wait()
+            Assert.False(File.Exists(Path.Combine(folder, "Hamlog.hdb")))   ' still trying when the folder came
+        Finally
+            wsjtx.Kill()
+            stop_form1(f)
+        End Try
+    End Sub
+
     ' J5 (THW running): the QSO goes to the TThwin window with WM_COPYDATA, not to Hamlog.hdb.
     <Fact>
     Public Sub New_qso_goes_to_a_running_thw_by_wm_copydata()

@@ -7,10 +7,11 @@ Public Class IniTests
         QRZcom_ID = "JA1ZZZ"
         ClubLog_mode_digi = "Yes"
         ja_dx_flag_zero = "Yes"
+        set_mode = "FT8"
         ini_write()
-        QRZcom_ID = "" : ClubLog_mode_digi = "" : ja_dx_flag_zero = "" : Save_LastNr_zenkai = "x"
+        QRZcom_ID = "" : ClubLog_mode_digi = "" : ja_dx_flag_zero = "" : set_mode = "" : Save_LastNr_zenkai = "x"
         ini_read()
-        Assert.Equal({"JA1ZZZ", "Yes", "Yes", ""}, {QRZcom_ID, ClubLog_mode_digi, ja_dx_flag_zero, Save_LastNr_zenkai})
+        Assert.Equal({"JA1ZZZ", "Yes", "Yes", "FT8", ""}, {QRZcom_ID, ClubLog_mode_digi, ja_dx_flag_zero, set_mode, Save_LastNr_zenkai})
         Assert.Equal("", GetIni("Config", "no_such_key", "", strPath & "FT8toThw.ini"))
     End Sub
 

@@ -38,7 +38,7 @@ Public Class UdpEqslTests
             call_private(f, "send_to_eQSL_sub")
             Dim sent() As String = File.ReadAllLines(Directory.GetFiles(received, "*send_to_eQSL.adi").Single())
             Assert.Equal("<EQSL_USER:6>JA1ZZZ<EQSL_PSWD:6>secret<APP_EQSL_QTH_NICKNAME:4>Home <eoh>", sent(2))
-            Assert.Equal(adif("W1ABC", "20261201", "101500", "14.075900", "FN42"), sent(3))
+            Assert.Equal(adif("DL1AA", "20261203", "080000", "14.076100"), sent(3))   ' the newest QSO of the merged log
         Finally
             server.Kill()
             stop_form1(f)
