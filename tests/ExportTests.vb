@@ -28,7 +28,7 @@ Public Class ExportTests
                      Form8.adif_record(rec("W1ABC", "26/12/16", "08:15U", "59", "57", "14.074", "SSB", "291", "FN42")))
     End Sub
 
-    ' J14: Export writes each service's file from the new Hamlog records; a second Export finds none.
+    ' Export writes each service's file from the new Hamlog records; a second Export finds none.
     <Fact>
     Public Sub Export_writes_the_new_records_per_service()
         setup_two_logs("[ADIF_LoTW]" & vbLf & "LoTW_mode_ssb=Yes" & vbLf & "LoTW_mode_cw=Yes" & vbLf & "LoTW_adif_out_ja_dx=DX" & vbLf & _

@@ -1,7 +1,7 @@
 Imports System.Net.Sockets
 
 Public Class ExternalLogTests
-    ' J6: JTDX's external log on TCP 52001; Timer2_Tick adds the QSO to the grid and to both logs,
+    ' JTDX's external log on TCP 52001; Timer2_Tick adds the QSO to the grid and to both logs,
     ' with error.log ticked (its file number is the window thread's).
     <Fact>
     Public Sub Tcp_message_adds_the_newest_jtdx_qso_once()

@@ -1,5 +1,5 @@
 Public Class FormTests
-    ' J1 + J12: no FT8toThw.ini opens 設定, whose Cancel leaves the window as it is; OK stores the values, the next start runs with them.
+    ' No FT8toThw.ini opens 設定, whose Cancel leaves the window as it is; OK stores the values, the next start runs with them.
     <Fact>
     Public Sub Settings_are_stored_by_ok_and_kept_by_cancel()
         setup_two_logs()
@@ -30,7 +30,7 @@ Public Class FormTests
         End Try
     End Sub
 
-    ' J13: the SNTP time of a reply, and the offset against the NTP stand-in; an empty or silent server is said.
+    ' The SNTP time of a reply, and the offset against the NTP stand-in; an empty or silent server is said.
     <Fact>
     Public Sub Adjust_time_reads_the_server_offset()
         Assert.Equal(New Date(2000, 1, 1, 0, 0, 0, 500, DateTimeKind.Utc), Form4.ntp_to_date({&HBC, &H17, &HC2, 0, &H80, 0, 0, 0}, 0))
@@ -54,7 +54,7 @@ Public Class FormTests
         End Try
     End Sub
 
-    ' J15: the error.log box writes error_FT8toThw.log with the ini, the password masked.
+    ' The error.log box writes error_FT8toThw.log with the ini, the password masked.
     <Fact>
     Public Sub Error_log_masks_the_password()
         setup_two_logs("login_password=secret")
@@ -70,7 +70,7 @@ Public Class FormTests
         End Try
     End Sub
 
-    ' J16: Exit saves the window position, and the next start puts the window there.
+    ' Exit saves the window position, and the next start puts the window there.
     <Fact>
     Public Sub Exit_saves_the_window_position()
         setup_two_logs()

@@ -7,7 +7,7 @@ Public Class HamlogTests
         Return start_form1()
     End Function
 
-    ' J4 + J5 (THW not running): a QSO added to WSJT-X's log goes to JTDX's log, the grid and Hamlog.hdb.
+    ' THW not running: a QSO added to WSJT-X's log goes to JTDX's log, the grid and Hamlog.hdb.
     <Fact>
     Public Sub New_wsjtx_qso_is_copied_shown_and_appended_to_the_hdb()
         Dim f As Form1 = start_with_wsjtx("time_utc_jst=all_jst")
@@ -27,7 +27,7 @@ Public Class HamlogTests
         End Try
     End Sub
 
-    ' J5 (THW not running), the append fails (its folder is missing): one more try, then no more.
+    ' THW not running, the append fails (its folder is missing): one more try, then no more.
     <Fact>
     Public Sub Failed_append_is_tried_once_more_only()
         Dim f As Form1 = start_with_wsjtx("")
@@ -47,7 +47,7 @@ Public Class HamlogTests
         End Try
     End Sub
 
-    ' J5 (THW running): the QSO goes to the TThwin window with WM_COPYDATA, not to Hamlog.hdb.
+    ' THW running: the QSO goes to the TThwin window with WM_COPYDATA, not to Hamlog.hdb.
     <Fact>
     Public Sub New_qso_goes_to_a_running_thw_by_wm_copydata()
         Dim f As Form1 = start_with_wsjtx("time_utc_jst=all_utc")

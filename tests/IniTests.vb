@@ -15,7 +15,7 @@ Public Class IniTests
         Assert.Equal("", GetIni("Config", "no_such_key", "", strPath & "FT8toThw.ini"))
     End Sub
 
-    ' J1: an ini of an older version is replaced: the two notices, then 設定.
+    ' An ini of an older version is replaced: the two notices, then 設定.
     <Fact>
     Public Sub Older_ini_opens_the_settings()
         setup_two_logs()

@@ -1,5 +1,5 @@
 Public Class JTAlertTests
-    ' J9: JTAlert's name and QTH go to Hamlog's Name and the chosen Rmks, only for the call they are of.
+    ' JTAlert's name and QTH go to Hamlog's Name and the chosen Rmks, only for the call they are of.
     <Fact>
     Public Sub Name_and_qth_come_from_jtalert_for_its_call_only()
         setup_two_logs("HamlogHdb_auto_append_flag=Yes" & vbLf & "send_to_thw_name_from_JTAlert=Yes" & vbLf & "qth_rmk_from_JTAlert=Rmk2" & vbLf & "pre_qth_from_JTAlert=Yes")

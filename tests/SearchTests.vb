@@ -5,7 +5,7 @@ Public Class SearchTests
         Return start_form1()
     End Function
 
-    ' J10: Enter in the search box shows beam, entity, grid and the QSO rows; Clear empties the box.
+    ' Enter in the search box shows beam, entity, grid and the QSO rows; Clear empties the box.
     <Fact>
     Public Sub Enter_shows_the_history_of_a_callsign()
         Dim f As Form1 = start_with_three_qsos()
@@ -26,7 +26,7 @@ Public Class SearchTests
         End Try
     End Sub
 
-    ' J11: a click on a grid cell shows that row and every QSO with that station.
+    ' A click on a grid cell shows that row and every QSO with that station.
     <Fact>
     Public Sub Cell_click_shows_the_station_history()
         Dim f As Form1 = start_with_three_qsos()

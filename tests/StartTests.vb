@@ -1,5 +1,5 @@
 Public Class StartTests
-    ' J1-J3: start with the ini and both logs: a dated backup, and the grid holds the merged QSOs; the merged
+    ' Start with the ini and both logs: a dated backup, and the grid holds the merged QSOs; the merged
     ' logs keep their headers first, another station's record, a comment with "#", even with JTDX's MyCall blank.
     <Fact>
     Public Sub Start_merges_both_logs_into_the_grid()
@@ -24,7 +24,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    ' J1 + J4: a start with one program's log only; a new QSO goes to Hamlog.hdb once and creates the other log.
+    ' A start with one program's log only; a new QSO goes to Hamlog.hdb once and creates the other log.
     <Fact>
     Public Sub Start_with_one_log_takes_each_new_qso_once()
         For Each prog As String In {"WSJT-X", "JTDX"}

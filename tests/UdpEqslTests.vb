@@ -1,7 +1,7 @@
 Imports System.Net.Sockets
 
 Public Class UdpEqslTests
-    ' J7: a WSJT-X logged-ADIF datagram on UDP 2333 reaches Hamlog.hdb once; one without <call: is ignored.
+    ' A WSJT-X logged-ADIF datagram on UDP 2333 reaches Hamlog.hdb once; one without <call: is ignored.
     <Fact>
     Public Sub Udp_qso_reaches_the_hdb_once()
         setup_two_logs("wsjtx_use_udp_n1mm_to_log=Yes" & vbLf & "HamlogHdb_auto_append_flag=Yes" & vbLf & "time_utc_jst=all_utc")
@@ -25,7 +25,7 @@ Public Class UdpEqslTests
         End Try
     End Sub
 
-    ' J8: send_to_eQSL_sub uploads send_to_eQSL.adi (login header and the QSO) to eQSL.cc's import.
+    ' send_to_eQSL_sub uploads send_to_eQSL.adi (login header and the QSO) to eQSL.cc's import.
     <Fact>
     Public Sub Qso_is_uploaded_to_eqsl()
         setup_two_logs("login_id=JA1ZZZ" & vbLf & "login_password=secret" & vbLf & "qth_nickname=Home")
