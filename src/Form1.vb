@@ -647,9 +647,7 @@ Public Class Form1
                         PrintLine(fileNo40, "    この行には , が含まれていません。")
                     End If
                 End If
-                Dim tmp2 = ","
-                Dim tmp3 = tmp
-                Dim ary() As String = tmp3.Split(New String() {tmp2}, StringSplitOptions.None)
+                Dim ary() As String = tmp.Split(","c)
                 strAry(0) = Microsoft.VisualBasic.Right("    " & ffp.ToString, 4)
                 strAry(1) = ary(0)  'ymd_adi
                 strAry(2) = ary(1)   'hhmm_adi
@@ -658,7 +656,7 @@ Public Class Form1
                 strAry(5) = ary(5)   'mode_adi
                 strAry(6) = ary(6)  'sent_adi
                 strAry(7) = ary(7)   'rcvd_adi
-                TB.Rows.Add(DirectCast(strAry, Object()))
+                TB.Rows.Add(strAry)
                 call_grid_ary_call.Add(UCase(ary(2)))
                 call_grid_ary_grid.Add(ary(3))
                 ffp = ffp + 1
@@ -755,9 +753,7 @@ Public Class Form1
                         PrintLine(fileNo40, "    この行には , が含まれていません。")
                     End If
                 End If
-                Dim tmp2 = ","
-                Dim tmp3 = tmp
-                Dim ary() As String = tmp3.Split(New String() {tmp2}, StringSplitOptions.None)
+                Dim ary() As String = tmp.Split(","c)
                 strAry(0) = Microsoft.VisualBasic.Right("    " & ffp.ToString, 4)
                 strAry(1) = ary(0)
                 strAry(2) = ary(1)
@@ -766,7 +762,7 @@ Public Class Form1
                 strAry(5) = ary(5)
                 strAry(6) = ary(6)
                 strAry(7) = ary(7)
-                TB.Rows.Add(DirectCast(strAry, Object()))
+                TB.Rows.Add(strAry)
                 ffp = ffp + 1
             Loop
             objStreamReader.Close()
@@ -842,9 +838,7 @@ Public Class Form1
                     PrintLine(fileNo40, "    この行には , が含まれていません。")
                 End If
             End If
-            Dim tmp2 = ","
-            Dim tmp3 = last_qso_data_csv
-            Dim ary() As String = tmp3.Split(New String() {tmp2}, StringSplitOptions.None)
+            Dim ary() As String = last_qso_data_csv.Split(","c)
             wsjtx_log_last_QSO_data_str_ary(0) = Microsoft.VisualBasic.Right("    " & ffp.ToString, 4)
             wsjtx_log_last_QSO_data_str_ary(1) = ary(0)  'Date
             wsjtx_log_last_QSO_data_str_ary(2) = ary(1)  'Time
@@ -853,7 +847,7 @@ Public Class Form1
             wsjtx_log_last_QSO_data_str_ary(5) = ary(5)   'mode_adi
             wsjtx_log_last_QSO_data_str_ary(6) = ary(6)  'sent_adi
             wsjtx_log_last_QSO_data_str_ary(7) = ary(7)   'rcvd_adi
-            TB.Rows.Add(DirectCast(wsjtx_log_last_QSO_data_str_ary, Object()))
+            TB.Rows.Add(wsjtx_log_last_QSO_data_str_ary)
             bbuf0 = ""
             For i As Integer = 0 To 5
                 bbuf0 = bbuf0 & wsjtx_log_last_QSO_data_str_ary(i) & " "
@@ -961,9 +955,7 @@ Public Class Form1
             ' "/" が含まれていれば文字の短い方をとる
             '-----------------------------------------------
             If InStr(calls_chk, "/") <> 0 Then
-                Dim delimiter = "/"
-                Dim tmp = calls_chk
-                Dim ary() As String = tmp.Split(New String() {delimiter}, StringSplitOptions.None)
+                Dim ary() As String = calls_chk.Split("/"c)
                 call_l = ary(0)
                 call_r = ary(1)
                 If Len(call_l) < Len(call_r) Then
@@ -1010,9 +1002,7 @@ Public Class Form1
                     Call check_qrg_freq_sub()
                 End If
                 If InStr(freq_thw, ".") > 0 Then
-                    Dim tmp3 = "."
-                    Dim tmp1 = freq_thw
-                    Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                    Dim ary() As String = freq_thw.Split("."c)
                     freq_thw = ary(0) & "." & Microsoft.VisualBasic.Left(ary(1) & "000", 3) 'freq 小数点後 3 桁にする
                 End If
             Else
@@ -1038,9 +1028,7 @@ Public Class Form1
             koumoku_data(3) = log_type    '  JTDX log or WSJT-X log
             ' rmks1　を指定された項目から作る
             If InStr(rmks1_koumoku_jun, ",") > 0 Then
-                Dim delimiter1 = ","
-                Dim jun_str1 = rmks1_koumoku_jun
-                Dim ary() As String = jun_str1.Split(New String() {delimiter1}, StringSplitOptions.None)
+                Dim ary() As String = rmks1_koumoku_jun.Split(","c)
                 buf1 = ""
                 For n_read = 0 To 3
                     For n_write = 0 To 3
@@ -1058,9 +1046,7 @@ Public Class Form1
             End If
             ' rmks2　を指定された項目から作る
             If InStr(rmks2_koumoku_jun, ",") > 0 Then
-                Dim tmp3 = ","
-                Dim tmp1 = rmks2_koumoku_jun
-                Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                Dim ary() As String = rmks2_koumoku_jun.Split(","c)
                 buf2 = ""
                 For n_read = 0 To 3
                     For n_write = 0 To 3
@@ -1132,9 +1118,7 @@ Public Class Form1
                     Call check_qrg_freq_sub()
                 End If
                 If InStr(freq_thw, ".") > 0 Then
-                    Dim tmp3 = "."
-                    Dim tmp1 = freq_thw
-                    Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                    Dim ary() As String = freq_thw.Split("."c)
                     freq_thw = ary(0) & "." & Microsoft.VisualBasic.Left(ary(1) & "000", 3) 'freq 小数点後 3 桁にする
                 End If
             Else
@@ -1546,9 +1530,7 @@ Public Class Form1
         If System.IO.File.Exists(wsjtx_log_adif) = True Then
             use_log_file_name = wsjtx_log_adif
             read_last_qso_wsjtx_adif_sub()
-            Dim tmp2 = ","
-            Dim tmp1 = last_qso_data_csv_wsjtx_
-            Dim ary() As String = tmp1.Split(New String() {tmp2}, StringSplitOptions.None)
+            Dim ary() As String = last_qso_data_csv_wsjtx_.Split(","c)
             dt1 = 0
             dt1 = Val(Replace(ary(0), "-", "") & Replace(ary(1), ":", ""))
         End If
@@ -1556,9 +1538,7 @@ Public Class Form1
         If System.IO.File.Exists(jtdx_log_adif) = True Then
             use_log_file_name = jtdx_log_adif
             read_last_qso_jtdx_adif_sub()
-            Dim tmp2 = ","
-            Dim tmp1 = last_qso_data_csv_jtdx_
-            Dim ary() As String = tmp1.Split(New String() {tmp2}, StringSplitOptions.None)
+            Dim ary() As String = last_qso_data_csv_jtdx_.Split(","c)
             dt2 = 0
             dt2 = Val(Replace(ary(0), "-", "") & Replace(ary(1), ":", ""))
         End If
@@ -1587,9 +1567,7 @@ Public Class Form1
             If buf0 = buf1 Then
                 buf2 = DataGridView1(1, j).Value
                 buf3 = DataGridView1(4, j).Value
-                Dim delimiter = "."
-                Dim freq_str = buf3
-                Dim ary() As String = freq_str.Split(New String() {delimiter}, StringSplitOptions.None)
+                Dim ary() As String = buf3.Split("."c)
                 buf3 = ary(0)  'freq
                 buf4 = DataGridView1(5, j).Value
                 tmp1 = ""
@@ -1631,9 +1609,7 @@ Public Class Form1
             If buf0 = buf1 Then
                 buf2 = DataGridView1(1, i).Value
                 buf3 = DataGridView1(4, i).Value
-                Dim delimiter = "."
-                Dim freq_str = buf3
-                Dim ary() As String = freq_str.Split(New String() {delimiter}, StringSplitOptions.None)
+                Dim ary() As String = buf3.Split("."c)
                 buf3 = ary(0)  'freq
                 buf4 = DataGridView1(5, i).Value
                 tmp1 = ""
@@ -1730,12 +1706,10 @@ Public Class Form1
 
         Dim upload_str As String
         Dim url1 As String   '　送るデータの　URL
-        Dim url2 As String
         upload_str = user & pass & qth & last_qso_data_adif
         url = System.Web.HttpUtility.UrlEncode(upload_str)
         url1 = Url0 & " " & url
-        url2 = url1
-        My.Computer.Network.UploadFile(fname, url2, login_id, login_password, False, 30000)
+        My.Computer.Network.UploadFile(fname, url1, login_id, login_password, False, 30000)
     End Sub
     Private Sub ExportADIFToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportADIFToolStripMenuItem.Click
         Timer8.Enabled = False
@@ -1899,9 +1873,7 @@ Public Class Form1
                         kidou_exe_name = "WSJT-X"
                         me_str_2 = log_type.ToUpper
                         Me.Text = me_str_1 & "  " & me_str_2 & "  " & me_str_3 & "  " & me_str_4
-                        Dim tmp3 = " "
-                        Dim tmp1 = win_title
-                        Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                        Dim ary() As String = win_title.Split(" "c)
                         Dim wsjtx_title As String = ary(0) & " " & ary(1)
                         Label11.Text = wsjtx_title   '   WSJT-X　を起動中
                         Dim arrNums() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
@@ -1928,11 +1900,9 @@ Public Class Form1
                             kidou_exe_name = "JTDX"
                             me_str_2 = log_type.ToUpper
                             Me.Text = me_str_1 & "  " & me_str_2 & "  " & me_str_3 & "  " & me_str_4
-                            Dim tmp3 = " "
-                            Dim tmp1 = win_title
-                            Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
-                            tmp1 = ary(0) & " " & ary(4)
-                            Label13.Text = tmp1   '   JTDX　を起動中
+                            Dim ary() As String = win_title.Split(" "c)
+                            Dim jtdx_title As String = ary(0) & " " & ary(4)
+                            Label13.Text = jtdx_title   '   JTDX　を起動中
                             Dim arrNums() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
                             Dim numbers As Integer = arrNums.Count()
                             jtdx_flag = 1   ' wsjtx /JTDX　いずれか１つ　2 つ同時には使えない
@@ -2045,9 +2015,7 @@ Public Class Form1
                         kidou_exe_name = "WSJT-X"
                         me_str_2 = log_type.ToUpper
                         Me.Text = me_str_1 & "  " & me_str_2 & "  " & me_str_3 & "  " & me_str_4
-                        Dim tmp3 = " "
-                        Dim tmp1 = win_title
-                        Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                        Dim ary() As String = win_title.Split(" "c)
                         Dim wsjtx_title As String = ary(0) & " " & ary(1)    '     WSJT-X のタイトル部分
                         Label11.Text = wsjtx_title   '   WSJT-X　を起動中
                         Dim arrNums2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
@@ -2083,9 +2051,7 @@ Public Class Form1
                             kidou_exe_name = "JTDX"
                             me_str_2 = log_type.ToUpper
                             Me.Text = me_str_1 & "  " & me_str_2 & "  " & me_str_3 & "  " & me_str_4
-                            Dim tmp3 = " "
-                            Dim tmp1 = win_title
-                            Dim ary() As String = tmp1.Split(New String() {tmp3}, StringSplitOptions.None)
+                            Dim ary() As String = win_title.Split(" "c)
                             Dim jtdx_title As String = ary(0) & " " & ary(4)
                             Label13.Text = jtdx_title   '   JTDX　を起動中
                             Dim arrNums As String() = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
@@ -2122,9 +2088,7 @@ Public Class Form1
     '   adif の行から FT8toThw で必要なデーター項目を取り出す
     '------------------------------------------------------------------------------
     Private Sub read_adif_sub()
-        Dim delimiter6 = "<"
-        Dim tmp0 = adif_sub_str
-        Dim ary6() As String = tmp0.Split(New String() {delimiter6}, StringSplitOptions.None)
+        Dim ary6() As String = adif_sub_str.Split("<"c)
         fp = ary6.GetUpperBound(0) - 1
         sub_mode_flag = 0
         submode_adi = ""
@@ -2132,9 +2096,7 @@ Public Class Form1
         band_adi = "" : freq_adi = "" : sent_adi = "" : rcvd_adi = ""
         For i As Integer = 1 To fp
             buf = ary6(i)
-            Dim delimiter7 = ">"
-            Dim tmp1 = buf
-            Dim ary7() As String = tmp1.Split(New String() {delimiter7}, StringSplitOptions.None)
+            Dim ary7() As String = buf.Split(">"c)
             If InStr("<" & buf, "<call:") > 0 Then
                 call_adi = ary7(1)
             ElseIf InStr("<" & buf, "<mode:") > 0 Then
