@@ -220,11 +220,10 @@ Module IniFile
                 If InStr(tmp, "MyCall=") > 0 Then
                     Dim sp1Keys As String() = New String(0) {}
                     sp1Keys(0) = "="
-                    Dim s As String = tmp
                     ' The match guarantees at least one "=", so result1 has an element 1. The
                     ' value is taken as is, with no trimming. A line "MyCall=" yields "". Text
                     ' after a second "=" is dropped; for example, "MyCall=A=B" gives "A".
-                    Dim result1 As String() = s.Split(sp1Keys, StringSplitOptions.None)
+                    Dim result1 As String() = tmp.Split(sp1Keys, StringSplitOptions.None)
                     my_callsign_jtdx = result1(1)
 
                     Exit Do
@@ -256,8 +255,7 @@ Module IniFile
                 If InStr(tmp, "MyCall=") > 0 Then
                     Dim sp1Keys As String() = New String(0) {}
                     sp1Keys(0) = "="
-                    Dim s As String = tmp
-                    Dim result1 As String() = s.Split(sp1Keys, StringSplitOptions.None)
+                    Dim result1 As String() = tmp.Split(sp1Keys, StringSplitOptions.None)
                     my_callsign_wsjtx = result1(1)
 
                     Exit Do

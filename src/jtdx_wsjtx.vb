@@ -24,24 +24,22 @@ Module jtdx_wsjtx
         Dim adif_delim(0) As String 'adif ファイルを 「<」で分割するためのデリミタ指定
         adif_delim(0) = "<"
 
-        Dim buffer As String = tmp
-        Dim tmplogin() As String = buffer.Split(adif_delim, System.StringSplitOptions.None)
+        Dim adif_fields() As String = tmp.Split(adif_delim, System.StringSplitOptions.None)
         ' Split on "<" puts the text before the first tag in element 0 and whatever follows the
         ' last "<" (normally the end-of-record tag) in the last element, so the loop covers only 1
         ' to upper bound minus 1. For "<call:3>ABC <eor>" the parts are "", "call:3>ABC ", "eor>",
         ' giving fp = 1. A line without "<" gives fp = -1 and the loop does not run.
-        fp = tmplogin.GetUpperBound(0) - 1
+        fp = adif_fields.GetUpperBound(0) - 1
         call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
         hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
-            buf = tmplogin(i)
+            buf = adif_fields(i)
 
             Dim s2_delim(0) As String '2つめの文字列を 「>」で分割するためのデリミタ指定
             s2_delim(0) = ">"
 
-            Dim s3 As String = buf
-            Dim s4() As String = s3.Split(s2_delim, System.StringSplitOptions.None)
+            Dim s4() As String = buf.Split(s2_delim, System.StringSplitOptions.None)
 
             ' Split removed the "<", so it is put back to anchor each tag at the start of the
             ' segment, which holds no other "<". The length after the colon is not used; the value
@@ -131,20 +129,18 @@ Module jtdx_wsjtx
         Dim adif_delim(0) As String 'adif ファイルを 「<」で分割するためのデリミタ指定
         adif_delim(0) = "<"
 
-        Dim buffer As String = tmp
-        Dim tmplogin() As String = buffer.Split(adif_delim, System.StringSplitOptions.None)
-        fp = tmplogin.GetUpperBound(0) - 1
+        Dim adif_fields() As String = tmp.Split(adif_delim, System.StringSplitOptions.None)
+        fp = adif_fields.GetUpperBound(0) - 1
         call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
         hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
-            buf = tmplogin(i)
+            buf = adif_fields(i)
 
             Dim s2_delim(0) As String '2つめの文字列を 「>」で分割するためのデリミタ指定
             s2_delim(0) = ">"
 
-            Dim s3 As String = buf
-            Dim s4() As String = s3.Split(s2_delim, System.StringSplitOptions.None)
+            Dim s4() As String = buf.Split(s2_delim, System.StringSplitOptions.None)
 
             If InStr("<" & buf, "<call:") > 0 Then
                 call_adi = s4(1)
@@ -223,20 +219,18 @@ Module jtdx_wsjtx
         Dim adif_delim(0) As String 'adif ファイルを 「<」で分割するためのデリミタ指定
         adif_delim(0) = "<"
 
-        Dim buffer As String = tmp
-        Dim tmplogin() As String = buffer.Split(adif_delim, System.StringSplitOptions.None)
-        fp = tmplogin.GetUpperBound(0) - 1
+        Dim adif_fields() As String = tmp.Split(adif_delim, System.StringSplitOptions.None)
+        fp = adif_fields.GetUpperBound(0) - 1
         call_adi = "" : gl_adi = "" : mode_adi = "" : sent_adi = "" : rcvd_adi = "" : ymd_adi = ""
         hhmm_adi = "" : freq_adi = "" : tx_pwr_adi = "" : comment_adi = "" : name_adi = ""
 
         For i As Integer = 1 To fp
-            buf = tmplogin(i)
+            buf = adif_fields(i)
 
             Dim s2_delim(0) As String '2つめの文字列を 「>」で分割するためのデリミタ指定
             s2_delim(0) = ">"
 
-            Dim s3 As String = buf
-            Dim s4() As String = s3.Split(s2_delim, System.StringSplitOptions.None)
+            Dim s4() As String = buf.Split(s2_delim, System.StringSplitOptions.None)
 
             If InStr("<" & buf, "<call:") > 0 Then
                 call_adi = s4(1)
