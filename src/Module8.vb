@@ -96,7 +96,6 @@ Module Module8
 
         'jtdx
         Dim index As Integer
-        Dim buf3, buf4 As String
         If System.IO.File.Exists(LocalApplicationData_path & "\JTDX\wsjtx_log.adi") = True Then
             fileName1 = LocalApplicationData_path & "\JTDX\wsjtx_log.adi"
             ' Encoding.Default is the system ANSI code page, and the log is written back in that
@@ -109,41 +108,39 @@ Module Module8
                 ' time; every other line, such as the header, is kept with "#" before it, which
                 ' sorts ahead of the dates.
                 bbuf = "#" & tmp1
-                    If InStr(tmp1, "<call:") > 0 Then
-                        Dim strArray() As String = New String() {"<"}
-                        buf4 = tmp1
-                        Dim str() As String = buf4.Split(strArray, StringSplitOptions.None)
-                        ' str(0) is the text before the first "<", and the last piece is not
-                        ' parsed. The loop therefore covers pieces 1 to count-2.
-                        fp = str.GetUpperBound(0) - 1
+                If InStr(tmp1, "<call:") > 0 Then
+                    Dim strArray() As String = New String() {"<"}
+                    Dim str() As String = tmp1.Split(strArray, StringSplitOptions.None)
+                    ' str(0) is the text before the first "<", and the last piece is not
+                    ' parsed. The loop therefore covers pieces 1 to count-2.
+                    fp = str.GetUpperBound(0) - 1
 
-                        For index = 1 To fp
-                            buf = str(index)
-                            Dim strArray1() As String = New String() {">"}
-                            buf3 = buf
-                            Dim str1() As String = buf3.Split(strArray1, StringSplitOptions.None)
-                            If InStr("<" & buf, "<call:") > 0 Then
-                                ' str1(1) is the field value that follows ">".
-                                call_adi = str1(1)
-                            ElseIf InStr("<" & buf, "<mode:") > 0 Then
-                                mode_adi = str1(1)
-                            ElseIf InStr("<" & buf, "qso_date:8") > 0 Then
-                                ymd_adi = str1(1)
-                            ElseIf InStr("<" & buf, "<time_on:4") > 0 Then
-                                hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
-                            ElseIf InStr("<" & buf, "<time_on:6") > 0 Then
-                                ' A six-digit time is cut to its first four digits, so "123456"
-                                ' becomes "1234" and the key has minute precision.
-                                hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
-                            ElseIf InStr("<" & buf, "<band:") > 0 Then
-                                band_adi = str1(1)
-                            End If
-                        Next
-                        ' The key is "yyyymmdd_hhmm#" followed by the whole line. Distinct
-                        ' therefore drops only lines that are identical character for character,
-                        ' and the text after the first "#" gives the line back.
-                        bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp1
-                    End If
+                    For index = 1 To fp
+                        buf = str(index)
+                        Dim strArray1() As String = New String() {">"}
+                        Dim str1() As String = buf.Split(strArray1, StringSplitOptions.None)
+                        If InStr("<" & buf, "<call:") > 0 Then
+                            ' str1(1) is the field value that follows ">".
+                            call_adi = str1(1)
+                        ElseIf InStr("<" & buf, "<mode:") > 0 Then
+                            mode_adi = str1(1)
+                        ElseIf InStr("<" & buf, "qso_date:8") > 0 Then
+                            ymd_adi = str1(1)
+                        ElseIf InStr("<" & buf, "<time_on:4") > 0 Then
+                            hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
+                        ElseIf InStr("<" & buf, "<time_on:6") > 0 Then
+                            ' A six-digit time is cut to its first four digits, so "123456"
+                            ' becomes "1234" and the key has minute precision.
+                            hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
+                        ElseIf InStr("<" & buf, "<band:") > 0 Then
+                            band_adi = str1(1)
+                        End If
+                    Next
+                    ' The key is "yyyymmdd_hhmm#" followed by the whole line. Distinct
+                    ' therefore drops only lines that are identical character for character,
+                    ' and the text after the first "#" gives the line back.
+                    bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp1
+                End If
                 Form1.ListBox1.Items.Add(bbuf)
                 Form1.ListBox4.Items.Add(bbuf)
             End While
@@ -158,10 +155,10 @@ Module Module8
 
             fileName5 = strPath & "jtdx_tmp_0.adi"
             ' Distinct keeps the first occurrence of each key, in the order the items were added.
-            Dim uniqueCarName22() As String = sortArray22.Distinct().ToArray()
+            Dim uniqueLines22() As String = sortArray22.Distinct().ToArray()
             Using sw_ = New System.IO.StreamWriter(fileName5, False, System.Text.Encoding.Default)
-                For i = 0 To uniqueCarName22.GetUpperBound(0)
-                    sw_.WriteLine(uniqueCarName22(i))
+                For i = 0 To uniqueLines22.GetUpperBound(0)
+                    sw_.WriteLine(uniqueLines22(i))
                 Next
             End Using
             fileName6 = LocalApplicationData_path & "\JTDX\wsjtx_log.adi"
@@ -175,8 +172,7 @@ Module Module8
                 tmp = sr2.ReadLine
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
-                    buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
+                    Dim str() As String = tmp.Split(strArray, 2, StringSplitOptions.None)
                     PrintLine(fileNo6, str(1))
                 End If
             End While
@@ -194,33 +190,31 @@ Module Module8
 
                 tmp2 = sr.ReadLine()
                 bbuf = "#" & tmp2
-                    If InStr(tmp2, "<call:") > 0 Then
-                        Dim strArray() As String = New String() {"<"}
-                        buf4 = tmp2
-                        Dim str() As String = buf4.Split(strArray, StringSplitOptions.None)
-                        fp = str.GetUpperBound(0) - 1
+                If InStr(tmp2, "<call:") > 0 Then
+                    Dim strArray() As String = New String() {"<"}
+                    Dim str() As String = tmp2.Split(strArray, StringSplitOptions.None)
+                    fp = str.GetUpperBound(0) - 1
 
-                        For index = 1 To fp
-                            buf = str(index)
-                            Dim strArray1() As String = New String() {">"}
-                            buf3 = buf
-                            Dim str1() As String = buf3.Split(strArray1, StringSplitOptions.None)
-                            If InStr("<" & buf, "<call:") > 0 Then
-                                call_adi = str1(1)
-                            ElseIf InStr("<" & buf, "<mode:") > 0 Then
-                                mode_adi = str1(1)
-                            ElseIf InStr("<" & buf, "qso_date:8") > 0 Then
-                                ymd_adi = str1(1)
-                            ElseIf InStr("<" & buf, "<time_on:4") > 0 Then
-                                hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
-                            ElseIf InStr("<" & buf, "<time_on:6") > 0 Then
-                                hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
-                            ElseIf InStr("<" & buf, "<band:") > 0 Then
-                                band_adi = str1(1)
-                            End If
-                        Next
-                        bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp2
-                    End If
+                    For index = 1 To fp
+                        buf = str(index)
+                        Dim strArray1() As String = New String() {">"}
+                        Dim str1() As String = buf.Split(strArray1, StringSplitOptions.None)
+                        If InStr("<" & buf, "<call:") > 0 Then
+                            call_adi = str1(1)
+                        ElseIf InStr("<" & buf, "<mode:") > 0 Then
+                            mode_adi = str1(1)
+                        ElseIf InStr("<" & buf, "qso_date:8") > 0 Then
+                            ymd_adi = str1(1)
+                        ElseIf InStr("<" & buf, "<time_on:4") > 0 Then
+                            hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
+                        ElseIf InStr("<" & buf, "<time_on:6") > 0 Then
+                            hhmm_adi = Microsoft.VisualBasic.Left(str1(1), 4)
+                        ElseIf InStr("<" & buf, "<band:") > 0 Then
+                            band_adi = str1(1)
+                        End If
+                    Next
+                    bbuf = ymd_adi & "_" & hhmm_adi & "#" & tmp2
+                End If
                 Form1.ListBox1.Items.Add(bbuf)
                 Form1.ListBox4.Items.Add(bbuf)
 
@@ -234,12 +228,12 @@ Module Module8
                 sortArray(i) = Form1.ListBox1.Items(i).ToString
             Next
             fileName5 = strPath & "wsjtx_tmp_0.adi"
-            Dim uniqueCarName() As String = sortArray.Distinct().ToArray()
+            Dim uniqueLines() As String = sortArray.Distinct().ToArray()
 
             Using sw_ = New System.IO.StreamWriter(fileName5, False, System.Text.Encoding.Default)
 
-                For i = 0 To uniqueCarName.GetUpperBound(0)
-                    sw_.WriteLine(uniqueCarName(i))
+                For i = 0 To uniqueLines.GetUpperBound(0)
+                    sw_.WriteLine(uniqueLines(i))
                 Next
             End Using
 
@@ -254,8 +248,7 @@ Module Module8
                 tmp = sr2.ReadLine
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
-                    buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
+                    Dim str() As String = tmp.Split(strArray, 2, StringSplitOptions.None)
                     PrintLine(fileNo6, str(1))
                 End If
 
@@ -282,12 +275,12 @@ Module Module8
             For i = 0 To Form1.ListBox4.Items.Count - 1
                 sortArray3(i) = Form1.ListBox4.Items(i).ToString
             Next
-            Dim uniqueCarName3() As String = sortArray3.Distinct().ToArray()
+            Dim uniqueLines3() As String = sortArray3.Distinct().ToArray()
             fileName1 = strPath & "jtdx_wsjtx_tmp_0.adi"
             Using sw_ = New System.IO.StreamWriter(fileName1, False, System.Text.Encoding.Default)
 
-                For i = 0 To uniqueCarName3.GetUpperBound(0)
-                    sw_.WriteLine(uniqueCarName3(i))
+                For i = 0 To uniqueLines3.GetUpperBound(0)
+                    sw_.WriteLine(uniqueLines3(i))
                 Next
             End Using
 
@@ -305,8 +298,7 @@ Module Module8
                 tmp = sr3.ReadLine
                 If Trim(tmp) <> "" Then
                     Dim strArray() As String = New String() {"#"}
-                    buf4 = tmp
-                    Dim str() As String = buf4.Split(strArray, 2, StringSplitOptions.None)
+                    Dim str() As String = tmp.Split(strArray, 2, StringSplitOptions.None)
                     ' Both logs receive identical lines in identical order.
                     PrintLine(fileNo5, str(1))
                     PrintLine(fileNo6, str(1))
