@@ -418,22 +418,22 @@ Public Class Form1
             If kidou_exe_name = "JTDX" Then
                 If transfer_to_external_log = "Yes" Then
                     If myListener_open_falg = 0 Then  '  read_ini_ok_sub で開いていなければ
-                    Dim port As Integer = 52001
-                    Dim localEP As New System.Net.IPEndPoint(If(IPAddress = "", System.Net.IPAddress.Any, System.Net.IPAddress.Parse(IPAddress)), port)
-                    Timer2.Enabled = True
-                    Timer2.Interval = 2000
-                    myListener_open_falg = 1
-                    '----------------------
-                    '  Listen 開始
-                    '----------------------
-                    myListener = New System.Net.Sockets.TcpListener(localEP)
-                    myListener.Start()
-                    '----------------------
-                    'クライアントからの接続要求を待機するスレッド
-                    '----------------------
-                    Dim listenThread As New System.Threading.Thread( _
-                        New System.Threading.ThreadStart(AddressOf ServerThread))
-                    listenThread.Start()
+                        Dim port As Integer = 52001
+                        Dim localEP As New System.Net.IPEndPoint(If(IPAddress = "", System.Net.IPAddress.Any, System.Net.IPAddress.Parse(IPAddress)), port)
+                        Timer2.Enabled = True
+                        Timer2.Interval = 2000
+                        myListener_open_falg = 1
+                        '----------------------
+                        '  Listen 開始
+                        '----------------------
+                        myListener = New System.Net.Sockets.TcpListener(localEP)
+                        myListener.Start()
+                        '----------------------
+                        'クライアントからの接続要求を待機するスレッド
+                        '----------------------
+                        Dim listenThread As New System.Threading.Thread( _
+                            New System.Threading.ThreadStart(AddressOf ServerThread))
+                        listenThread.Start()
                     End If
                 Else
                     Timer8.Interval = 2000
