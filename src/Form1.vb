@@ -1876,17 +1876,17 @@ Public Class Form1
                         Dim ary() As String = win_title.Split(" "c)
                         Dim wsjtx_title As String = ary(0) & " " & ary(1)
                         Label11.Text = wsjtx_title   '   WSJT-X　を起動中
-                        Dim arrNums() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                        Dim numbers As Integer = arrNums.Count()
-                        ft8_str_last = arrNums(numbers - 1)
-                        ft8_str_last_wsjtx = arrNums(numbers - 1)
-                        wsjtx_rec = numbers
+                        Dim log_lines() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                        Dim line_count As Integer = log_lines.Count()
+                        ft8_str_last = log_lines(line_count - 1)
+                        ft8_str_last_wsjtx = log_lines(line_count - 1)
+                        wsjtx_rec = line_count
                         wsjtx_flag = 1
-                        Label12.Text = numbers.ToString & " 件"
+                        Label12.Text = line_count.ToString & " 件"
                         Label12.Enabled = True
                         wsjtx_last_adif_rec_mae = wsjtx_rec
                         Timer8.Enabled = False
-                        last_qso_data_adif = arrNums(numbers - 1)
+                        last_qso_data_adif = log_lines(line_count - 1)
                         adif_log_file_path = wsjtx_log_adif
                     End If
                 End If
@@ -1903,20 +1903,20 @@ Public Class Form1
                             Dim ary() As String = win_title.Split(" "c)
                             Dim jtdx_title As String = ary(0) & " " & ary(4)
                             Label13.Text = jtdx_title   '   JTDX　を起動中
-                            Dim arrNums() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                            Dim numbers As Integer = arrNums.Count()
+                            Dim log_lines() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                            Dim line_count As Integer = log_lines.Count()
                             jtdx_flag = 1   ' wsjtx /JTDX　いずれか１つ　2 つ同時には使えない
-                            ft8_str_last = arrNums(numbers - 1)
-                            jtdx_rec = numbers
+                            ft8_str_last = log_lines(line_count - 1)
+                            jtdx_rec = line_count
                             Timer8.Enabled = False
-                            last_qso_data_adif = arrNums(numbers - 1)
-                            ft8_str_last_jtdx = arrNums(numbers - 1)
+                            last_qso_data_adif = log_lines(line_count - 1)
+                            ft8_str_last_jtdx = log_lines(line_count - 1)
                             Label14.Text = jtdx_rec.ToString & " 件" '　起動中
                             Label14.Enabled = True
                             jtdx_last_adif_rec_mae = jtdx_rec
                             If System.IO.File.Exists(wsjtx_log_adif) = True Then
-                                Dim arrNums2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                                Dim numbers2 As Integer = arrNums2.Count()
+                                Dim log_lines2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                                Dim line_count2 As Integer = log_lines2.Count()
                             End If
                             adif_log_file_path = jtdx_log_adif
                         End If
@@ -1930,15 +1930,15 @@ Public Class Form1
         If wsjtx_flag = 0 Then
             Label11.Text = "WSJT-X 起動していない"
             If System.IO.File.Exists(wsjtx_log_adif) = True Then
-                Dim arrNums_wsjtx() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                Dim numbers_wsjtx As Integer = arrNums_wsjtx.Count()
-                ft8_str_last = arrNums_wsjtx(numbers_wsjtx - 1)
-                ft8_str_last_wsjtx = arrNums_wsjtx(numbers_wsjtx - 1)
-                wsjtx_rec = numbers_wsjtx
-                Label12.Text = numbers_wsjtx.ToString & " 件"
+                Dim log_lines_wsjtx() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                Dim line_count_wsjtx As Integer = log_lines_wsjtx.Count()
+                ft8_str_last = log_lines_wsjtx(line_count_wsjtx - 1)
+                ft8_str_last_wsjtx = log_lines_wsjtx(line_count_wsjtx - 1)
+                wsjtx_rec = line_count_wsjtx
+                Label12.Text = line_count_wsjtx.ToString & " 件"
                 Label12.Enabled = False
                 wsjtx_last_adif_rec_mae = wsjtx_rec
-                last_qso_data_adif = arrNums_wsjtx(numbers_wsjtx - 1)
+                last_qso_data_adif = log_lines_wsjtx(line_count_wsjtx - 1)
                 adif_log_file_path = wsjtx_log_adif
             End If
             kidou_exe_name = ""
@@ -1947,13 +1947,13 @@ Public Class Form1
         If jtdx_flag = 0 Then
             Label13.Text = "JTDX 起動していない"
             If System.IO.File.Exists(jtdx_log_adif) = True Then
-                Dim arrNums_jtdx() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                Dim numbers_jtdx As Integer = arrNums_jtdx.Count()
-                ft8_str_last = arrNums_jtdx(numbers_jtdx - 1)
-                jtdx_rec = numbers_jtdx
+                Dim log_lines_jtdx() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                Dim line_count_jtdx As Integer = log_lines_jtdx.Count()
+                ft8_str_last = log_lines_jtdx(line_count_jtdx - 1)
+                jtdx_rec = line_count_jtdx
                 jtdx_last_adif_rec_mae = jtdx_rec
-                last_qso_data_adif = arrNums_jtdx(numbers_jtdx - 1)
-                ft8_str_last_jtdx = arrNums_jtdx(numbers_jtdx - 1)
+                last_qso_data_adif = log_lines_jtdx(line_count_jtdx - 1)
+                ft8_str_last_jtdx = log_lines_jtdx(line_count_jtdx - 1)
                 Label14.Text = jtdx_rec.ToString & " 件"
                 Label14.Enabled = False
             End If
@@ -2018,24 +2018,24 @@ Public Class Form1
                         Dim ary() As String = win_title.Split(" "c)
                         Dim wsjtx_title As String = ary(0) & " " & ary(1)    '     WSJT-X のタイトル部分
                         Label11.Text = wsjtx_title   '   WSJT-X　を起動中
-                        Dim arrNums2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                        Dim numbers2 As Integer = arrNums2.Count()
-                        wsjtx_rec = numbers2
+                        Dim log_lines2() As String = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                        Dim line_count2 As Integer = log_lines2.Count()
+                        wsjtx_rec = line_count2
                         wsjtx_flag = 1   ' wsjtx /JTDX　いずれか１つ　2 つ同時には使えない
-                        Label12.Text = numbers2.ToString & " 件"
+                        Label12.Text = line_count2.ToString & " 件"
                         Label12.Enabled = True
                         If wsjtx_last_adif_rec_mae < wsjtx_rec Then
                             Timer8.Enabled = False
-                            last_qso_data_adif = arrNums2(numbers2 - 1)
-                            ft8_str_last_wsjtx = arrNums2(numbers2 - 1)
+                            last_qso_data_adif = log_lines2(line_count2 - 1)
+                            ft8_str_last_wsjtx = log_lines2(line_count2 - 1)
                             ft8_str_last = ft8_str_last_wsjtx
                             Call add_adif_to_Hamlog_Timer8_sub()
                         End If
                         wsjtx_last_adif_rec_mae = wsjtx_rec
                         If System.IO.File.Exists(jtdx_log_adif) = True Then
-                            Dim arrNums() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                            Dim numbers As Integer = arrNums.Count()
-                            jtdx_rec = numbers
+                            Dim log_lines() As String = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                            Dim line_count As Integer = log_lines.Count()
+                            jtdx_rec = line_count
                             Label14.Text = jtdx_rec.ToString & " 件" '　起動中
                             Label14.Enabled = False
                         End If
@@ -2054,26 +2054,26 @@ Public Class Form1
                             Dim ary() As String = win_title.Split(" "c)
                             Dim jtdx_title As String = ary(0) & " " & ary(4)
                             Label13.Text = jtdx_title   '   JTDX　を起動中
-                            Dim arrNums As String() = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                            Dim numbers As Integer = arrNums.Count()
+                            Dim log_lines As String() = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                            Dim line_count As Integer = log_lines.Count()
                             jtdx_flag = 1   ' wsjtx /JTDX　いずれか１つ　2 つ同時には使えない
-                            jtdx_rec = numbers
+                            jtdx_rec = line_count
                             If jtdx_last_adif_rec_mae < jtdx_rec Then
                                 Timer8.Enabled = False
-                                last_qso_data_adif = arrNums(numbers - 1)
-                                ft8_str_last_jtdx = arrNums(numbers - 1)
-                                ft8_str_last = arrNums(numbers - 1)
+                                last_qso_data_adif = log_lines(line_count - 1)
+                                ft8_str_last_jtdx = log_lines(line_count - 1)
+                                ft8_str_last = log_lines(line_count - 1)
                                 Call add_adif_to_Hamlog_Timer8_sub()
-                                jtdx_rec = numbers   '  JTDX の log の件数に戻す
+                                jtdx_rec = line_count   '  JTDX の log の件数に戻す
                             End If
                             Label14.Text = jtdx_rec.ToString & " 件" '　起動中
                             Label14.Enabled = True
                             jtdx_last_adif_rec_mae = jtdx_rec
                             If System.IO.File.Exists(wsjtx_log_adif) = True Then
-                                Dim arrNums2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                                Dim numbers2 As Integer = arrNums2.Count()
-                                wsjtx_rec = numbers2
-                                Label12.Text = numbers2.ToString & " 件"
+                                Dim log_lines2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                                Dim line_count2 As Integer = log_lines2.Count()
+                                wsjtx_rec = line_count2
+                                Label12.Text = line_count2.ToString & " 件"
                                 Label12.Enabled = False
                             End If
                         End If
@@ -2174,15 +2174,15 @@ Public Class Form1
                     PrintLine(fileNo3, ft8_str_last_jtdx)
                 End If
                 FileClose(fileNo3)
-                Dim arrNums As String() = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
-                Dim numbers As Integer = arrNums.Count()
-                jtdx_rec = numbers
+                Dim log_lines As String() = System.IO.File.ReadAllLines(jtdx_log_adif, System.Text.Encoding.Default)
+                Dim line_count As Integer = log_lines.Count()
+                jtdx_rec = line_count
                 wsjtx_rec = jtdx_rec
                 wsjtx_last_adif_rec_mae = jtdx_rec
 
-                Dim arrNums2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
-                Dim numbers2 As Integer = arrNums2.Count()
-                wsjtx_rec = numbers2
+                Dim log_lines2 As String() = System.IO.File.ReadAllLines(wsjtx_log_adif, System.Text.Encoding.Default)
+                Dim line_count2 As Integer = log_lines2.Count()
+                wsjtx_rec = line_count2
                 jtdx_rec = wsjtx_rec
                 jtdx_last_adif_rec_mae = wsjtx_rec
             End If
